@@ -1,0 +1,1801 @@
+Imports ADODB
+Imports ADOX
+Imports System.Data.OleDb
+Imports PFLDatabaseConverter.DataClasses
+Imports System.Math
+
+Module CreateNewDatabase
+    Public cb As OleDbCommandBuilder
+
+    Public daAcftType As New OleDbDataAdapter
+    Public daUserPref As New OleDbDataAdapter
+    Public daICAO As New OleDbDataAdapter
+    Public daFlightLog As New OleDbDataAdapter
+    Public daAuxTime As New OleDbDataAdapter
+    Public daFTimeType As New OleDbDataAdapter
+    Public daAuxPresets As New OleDbDataAdapter
+    Public daAuxToPreset As New OleDbDataAdapter
+    Public daEventAcc As New OleDbDataAdapter
+    Public daAcftTails As New OleDbDataAdapter
+    Public daEventInfo As New OleDbDataAdapter
+    Public daOPR As New OleDbDataAdapter
+    Public daInitialTimes As New OleDbDataAdapter
+
+    Public daOldAcftType As New OleDbDataAdapter
+    Public daOldAnnualTotals As New OleDbDataAdapter
+    Public daOldUserPref As New OleDbDataAdapter
+    Public daOldICAO As New OleDbDataAdapter
+    Public daOldFlightLog As New OleDbDataAdapter
+    Public daOldAuxTime As New OleDbDataAdapter
+    Public daOldEventAcc As New OleDbDataAdapter
+    Public daOldEventInfo As New OleDbDataAdapter
+    Public daOldOPR As New OleDbDataAdapter
+    Public daOldInitialTimes As New OleDbDataAdapter
+
+    Function MakeNewDB(ByVal sDatabasePath) As Boolean
+        Dim Cat As ADOX.Catalog = New ADOX.Catalog
+        Dim Cmd As ADODB.Command
+        Dim Cnx As ADODB.Connection
+        Dim strCmd As String
+        Dim strRangeVal As String
+        Dim strTableName As String
+
+        ' sDatabasePath is a folder prefix, and the file name is appended as is, so it must end
+        ' with a separator. For example, "Logs\" gives "Logs\PFL2.0.mdb".
+        sDatabasePath += "PFL2.0.mdb"
+
+        Try
+            'Make sure this database doesn't already exist...delete if it does.
+
+            If IO.File.Exists(sDatabasePath) Then
+                ' A read-only file cannot be deleted, so its attributes are reset first, and any
+                ' database already at this path is replaced.
+                IO.File.SetAttributes(sDatabasePath, IO.FileAttributes.Normal)
+                IO.File.Delete(sDatabasePath)
+            End If
+
+            Dim strDirectoryName As String = IO.Path.GetDirectoryName(CStr(sDatabasePath))
+
+            Dim di As New IO.DirectoryInfo(strDirectoryName)
+            If Not di.Exists Then di.Create()
+
+
+            ' Engine Type 5 creates a Jet 4.0 format file.
+            Dim strCreateSql = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & sDatabasePath & ";" & "Jet OLEDB:Engine Type=5"
+
+
+            Cat.Create(strCreateSql)
+
+            Console.WriteLine("Database Created Successfully")
+
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Database Create Error")
+            Return False
+        Finally
+            Cat = Nothing
+        End Try
+
+
+        Cmd = New ADODB.Command
+        Cnx = New ADODB.Connection
+
+        Try
+            strRangeVal = """Microsoft.Jet.OLEDB.4.0"";Data Source=" & Chr(34) & sDatabasePath & Chr(34)
+            Cnx.Open("Provider=" & strRangeVal)
+
+            Cmd.ActiveConnection = Cnx
+
+            strTableName = "tblAcftType"
+            strCmd = "CREATE TABLE tblAcftType (AcftTypeID int IDENTITY(1, 1)Primary " _
+                       & "Key NOT NULL,Name nvarchar(10) NOT NULL,Wing smallint NOT NULL,Propulsion smallint NOT NULL,EngineNum smallint NOT NULL,SeatConfig smallint NOT NULL,LongName nvarchar(40) NULL,AcftMaker nvarchar(25) NULL,Heavy bit NULL,HiPerf bit NULL,Military bit NULL,Fighter bit NULL,SeatPref smallint NULL,Retractable bit NOT NULL)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+
+            strTableName = "tblAcftTails"
+            strCmd = "CREATE TABLE tblAcftTails (AcftTailID int IDENTITY(1, 1)Primary " _
+                       & "Key NOT NULL,AcftTypeID int NOT NULL,TailNum nvarchar(12) NOT NULL,NoseNum nvarchar(12) NULL,DateLastFlown datetime NULL,DateMade datetime NULL)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+
+            strTableName = "tblFlightLog"
+            ' The table is created as tblFLightLog, and because Jet table names are
+            ' case-insensitive, the queries on tblFlightLog still reach it.
+            strCmd = "CREATE TABLE tblFLightLog (EventID int IDENTITY(1, 1)Primary " _
+                       & "Key NOT NULL,FltDate datetime NULL, intFrom int NULL, intTo int NULL, Tail " _
+                       & "int NULL, intType int NULL, dOut datetime NULL, dOff datetime NULL, dOn datetime NULL," _
+                       & " dIn datetime NULL, Commander " _
+                       & "tinyint NULL, Crew ntext NULL, Notes ntext NULL, FltNum nvarchar(30) NULL)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+
+            strTableName = "tblAuxPresets"
+            strCmd = "CREATE TABLE tblAuxPresets (ID int IDENTITY(1, 1)Primary Key NOT NULL,Name nvarchar(25) NOT NULL, Notes ntext NULL)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxPresets (ID, Name, Notes) VALUES (1, 'Mil IFR', 'Standard military flight')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxPresets (ID, Name, Notes) VALUES (2, 'NVG', 'NVG flight')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+
+            strTableName = "tblAuxToPreset"
+            strCmd = "CREATE TABLE tblAuxToPreset (ID int IDENTITY(1, 1)Primary Key NOT NULL,PresetID int NOT NULL, SortOrder int NOT NULL, AuxID int NOT NULL)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            ' Preset 1 lists aux types 1 to 7 and preset 2 lists 1 to 8, each with SortOrder
+            ' matching its position.
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (1, 1, 1, 1)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (2, 1, 2, 2)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (3, 1, 3, 3)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (4, 1, 4, 4)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (5, 1, 5, 5)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (6, 1, 6, 6)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (7, 1, 7, 7)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (8, 2, 1, 1)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (9, 2, 2, 2)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (10, 2, 3, 3)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (11, 2, 4, 4)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (12, 2, 5, 5)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (13, 2, 6, 6)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (14, 2, 7, 7)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblAuxToPreset (ID, PresetID, SortOrder, AuxID) VALUES (15, 2, 8, 8)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+
+            strTableName = "tblAuxFlightTime"
+            strCmd = "CREATE TABLE tblAuxFlightTime (ID int IDENTITY(1, 1)Primary Key NOT NULL," _
+                      & "EventID int NOT NULL,TimeTypeID int NOT NULL,FlightTime int NOT NULL)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+
+            ' The preset rows below give explicit IDENTITY values. IDs 1 to 13 must stay aligned
+            ' with the hard-coded att.id and NewAuxTime values used by the conversions. Types 1 to
+            ' 5 are not concurrent, and 6 to 13 are.
+            strTableName = "tblFlightTimeType"
+            strCmd = "CREATE TABLE tblFlightTimeType (ID int IDENTITY(1, 1)Primary Key NOT NULL,Name nvarchar(25) NOT NULL, SortOrder int NOT NULL, Concurrent bit NOT NULL)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblFlightTimeType(ID, Name, Concurrent, SortOrder) VALUES (1, 'Primary', '0', '1')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblFlightTimeType(ID, Name, Concurrent, SortOrder) VALUES (2, 'Secondary', '0', '2')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblFlightTimeType(ID, Name, Concurrent, SortOrder) VALUES (3, 'Instructor', '0', '3')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblFlightTimeType(ID, Name, Concurrent, SortOrder) VALUES (4, 'Evaluator', '0', '4')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblFlightTimeType(ID, Name, Concurrent, SortOrder) VALUES (5, 'Other', '0', '5')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblFlightTimeType(ID, Name, Concurrent, SortOrder) VALUES (6, 'Night', '1', '6')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblFlightTimeType(ID, Name, Concurrent, SortOrder) VALUES (7, 'IFR', '1', '7')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblFlightTimeType(ID, Name, Concurrent, SortOrder) VALUES (8, 'Dual Recvd', '1', '8')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblFlightTimeType(ID, Name, Concurrent, SortOrder) VALUES (9, 'X Country', '1', '9')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblFlightTimeType(ID, Name, Concurrent, SortOrder) VALUES (10, 'Solo', '1', '10')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblFlightTimeType(ID, Name, Concurrent, SortOrder) VALUES (11, 'SimIFR', '1', '11')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblFlightTimeType(ID, Name, Concurrent, SortOrder) VALUES (12, 'Formation', '1', '12')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+            strCmd = "INSERT INTO tblFlightTimeType(ID, Name, Concurrent, SortOrder) VALUES (13, 'Simulator', '1', '13')"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+
+            strTableName = "tblEventAcc"
+            strCmd = "CREATE TABLE tblEventAcc (EventAccID int IDENTITY(1, 1)Primary " _
+                       & "Key NOT NULL,EventID int NOT NULL, EventInfoID int NOT NULL, NumAcc smallint NOT NULL, DayOrNt bit NOT NULL, Seat smallint NOT NULL)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+
+            strTableName = "tblEventInfo"
+            strCmd = "CREATE TABLE tblEventInfo (EventInfoID int IDENTITY(1, 1)Primary " _
+                       & "Key NOT NULL,EventName nvarchar(20) NOT NULL, EventLongName nvarchar(50) NULL, EventTypeID int NOT NULL)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+
+            strTableName = "tblICAO"
+            strCmd = "CREATE TABLE tblICAO (ICAOID int IDENTITY(1, 1)Primary Key NOT NULL,ICAO varchar(20) NOT NULL UNIQUE, DateLast datetime NULL, AirportName varchar(30) NULL, UTCSt smallint NULL, UTCDt smallint NULL, Lat varchar(25) NULL, Longitude varchar(25) NULL, City varchar(25) NULL, State varchar(25) NULL, Country varchar(25) NULL)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+
+            strTableName = "tblUserPref"
+            strCmd = "CREATE TABLE tblUserPref (ID int IDENTITY(1, 1)Primary Key NOT NULL,PrefName nvarchar(35), PrefValue nvarchar(35) NOT NULL)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+
+            strTableName = "tblInitialTimes"
+            strCmd = "CREATE TABLE tblInitialTimes (ID int IDENTITY(1, 1)Primary " _
+                       & "Key NOT NULL,AcftTypeID int NOT NULL, TimeTypeID int NOT NULL, CommandID int NOT NULL, AddForTotal bit NOT NULL, FlightTime int NOT NULL)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+
+            strTableName = "tblOPRData"
+            strCmd = "CREATE TABLE tblOPRData (ID int IDENTITY(1, 1)Primary " _
+                       & "Key NOT NULL,EventID int NOT NULL, PAX int NOT NULL, Cargo int NOT NULL)"
+            Cmd.CommandText = strCmd
+            Cmd.Execute()
+
+        Catch ex As Exception
+            ' The caption names the last table started, which shows which CREATE or INSERT failed.
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Initialize New Database Error in Table " & strTableName)
+            Return False
+        Finally
+            Cmd = Nothing
+
+            Cat = Nothing
+
+            ' close the connection
+            Cnx.Close()
+
+            ' set the connection to nothing
+            Cnx = Nothing
+        End Try
+        Return True
+    End Function
+
+
+    ''' <summary>
+    ''' All adapters share one unopened connection, which Fill and Update open and close on each
+    ''' call. Each command builder generates its commands from the SELECT, so the key column must
+    ''' stay in the list. An OleDbException stops setup at the failing table, and later adapters get
+    ''' no SelectCommand.
+    ''' </summary>
+    Public Sub SetupNewAdapters(ByVal sDatabasePath As String)
+
+        Dim Connector As OleDbConnection = New OleDbConnection
+        Connector.ConnectionString =
+               "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & sDatabasePath _
+                & ";Jet OLEDB:Engine Type=5"
+
+        Dim SQLCmd As New OleDbCommand
+        Dim strTableName As String
+
+        Try
+
+            strTableName = "Aircaft"
+            Dim mySQL = "SELECT AcftTypeID, Name, Wing, Propulsion, EngineNum, SeatConfig, LongName, AcftMaker, Heavy, HiPerf, Military, Fighter, SeatPref, Retractable " _
+                 & " FROM tblAcftType "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daAcftType.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daAcftType)
+
+            strTableName = "Flight Log"
+            mySQL = "SELECT EventID, FltDate, intFrom, intTo, Tail, intType, dOut, dOff, dOn, dIn, Commander, Crew, Notes, FltNum" _
+                 & " FROM tblFlightLog" _
+                 & " ORDER BY FltDate, dOut ASC"
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daFlightLog.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daFlightLog)
+
+            strTableName = "User Pref"
+            mySQL = "SELECT ID, PrefName, PrefValue" _
+                 & " FROM tblUserPref "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daUserPref.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daUserPref)
+
+            strTableName = "Time Type"
+            mySQL = "SELECT ID, Name, SortOrder, Concurrent" _
+                & " FROM tblFlightTimeType "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daFTimeType.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daFTimeType)
+
+            strTableName = "Aux Presets"
+            mySQL = "SELECT ID, Name, Notes" _
+                & " FROM tblAuxPresets "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daAuxPresets.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daAuxPresets)
+
+            strTableName = "Aux To Preset"
+            mySQL = "SELECT ID, PresetID, SortOrder, AuxID" _
+                  & " FROM tblAuxToPreset"
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daAuxToPreset.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daAuxToPreset)
+
+            strTableName = "Aux Time"
+            mySQL = "SELECT ID, EventID, TimeTypeID, FlightTime" _
+                & " FROM tblAuxFlightTime "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daAuxTime.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daAuxTime)
+
+            strTableName = "Events Accomplished"
+            mySQL = "SELECT EventAccID, EventID, EventInfoID, NumAcc, DayOrNt, Seat" _
+            & " FROM tblEventAcc "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daEventAcc.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daEventAcc)
+
+            strTableName = "Event Info"
+            mySQL = "SELECT EventInfoID, EventName, EventLongName, EventTypeID" _
+             & " FROM tblEventInfo "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daEventInfo.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daEventInfo)
+
+            strTableName = "OPR Info"
+            mySQL = "SELECT ID, EventID, PAX , Cargo" _
+             & " FROM tblOPRData "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daOPR.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daOPR)
+
+            strTableName = "Aircraft Tails"
+
+            mySQL = "SELECT AcftTailID, AcftTypeID, TailNum, NoseNum, DateLastFlown, DateMade " _
+            & "FROM tblAcftTails "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daAcftTails.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daAcftTails)
+
+            strTableName = "ICAO"
+            mySQL = "SELECT ICAOID, ICAO, DateLast, AirportName, UTCSt, UTCDt, Lat, Longitude, City, State, Country" _
+            & " FROM tblICAO "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daICAO.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daICAO)
+
+            strTableName = "Initial Times"
+            mySQL = "SELECT ID, AcftTypeID, TimeTypeID, CommandID, AddForTotal, FlightTime" _
+            & " FROM tblInitialTimes "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daInitialTimes.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daInitialTimes)
+
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, CStr(strTableName + " DataAdapter Config Error"))
+
+
+        End Try
+
+    End Sub
+
+
+    Public Sub SetupOldAdapters(ByVal sDatabasePath As String)
+        Dim Connector As OleDbConnection = New OleDbConnection
+        Connector.ConnectionString =
+              "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & sDatabasePath _
+               & ";Jet OLEDB:Engine Type=5"
+        Dim SQLCmd As New OleDbCommand
+
+        Dim strTableName As String
+
+        Try
+
+
+            strTableName = "Aircaft"
+            Dim mySQL = "SELECT AcftTypeID, AcftTypeName, booHeavy, booMultiEngine, booTurbine, booHighPerformance, booTurboProp, booRetractable, booMilitary, booFighter, txtLongAcftName, txtActMaker, intSeatConfig " _
+            & " FROM tblAcftType "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daOldAcftType.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daOldAcftType)
+
+            strTableName = "Flight Log"
+            ' Night is selected twice, so the indexes after it are shifted: 11 and 12 are both
+            ' Night, 13 is IFR, 14 booCommander, 15 memCrew, 16 Notes, 17 booDeadhead, 18 booSIC
+            ' and 19 txtFlightNumber. The index reads in ConverttblFlightLog depend on this exact
+            ' list.
+            mySQL = "SELECT EventID, dteDate, intFrom, intTo, strTail, intType, dteOut, dteOff, dteOn, dteIn, Block, Night, Night, IFR, booCommander, memCrew, Notes, booDeadhead, booSIC, txtFlightNumber, Sim, Training" _
+            & " FROM tblFlightLogPPC " _
+            & "ORDER BY EventID"
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daOldFlightLog.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daOldFlightLog)
+
+            strTableName = "User Pref"
+            mySQL = "SELECT PrefID, PrefText" _
+                 & " FROM tblUserPref "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daOldUserPref.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daOldUserPref)
+
+            strTableName = "Aux Time"
+            ' This column order sets the Row indexes used in ConverttblFlightLog, from 2 =
+            ' dblXCountry to 14 = dblCustom02.
+            mySQL = "SELECT AuxFlightTimeID, EventID, dblXCountry, dblSolo, dblFormation, dblEvaluatorTime, dblIPTime, " _
+                & " dblPrimaryTime, dblSecondaryTime, dblSimIFR, dblDualReceived, " _
+                & " dblSimular, dblOtherTime, dblCustom01, dblCustom02" _
+            & " FROM tblAuxFLightTime "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daOldAuxTime.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daOldAuxTime)
+
+            strTableName = "Events Accomplished"
+            mySQL = "SELECT EvenAccID, LogEventID, EventInfoID, NumAcc, DayOrNt, Seat " _
+             & "FROM tblEventAcc "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daOldEventAcc.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daOldEventAcc)
+
+            strTableName = "Event Info"
+            mySQL = "SELECT EventInfoID, EventName, LongName, EventType " _
+             & "FROM tblEventInfo "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daOldEventInfo.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daOldEventInfo)
+
+            strTableName = "OPR Info"
+            mySQL = "SELECT OPRInfoID, EventID, dblPAX , dblCargo" _
+             & " FROM tblOPRData "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daOldOPR.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daOldOPR)
+
+            strTableName = "ICAO"
+            mySQL = "SELECT ICAOID, ICAO, DateLast, AirportName, LatLong" _
+             & " FROM tblICAO "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daOldICAO.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daOldICAO)
+
+            strTableName = "Initial Times"
+            ' Columns 3 to 22 are SubCat1 to SubCat20 and 23 is CheckArray, and
+            ' ConvertInitialTimes reads them by position.
+            mySQL = "SELECT AnnTotalID, intYear, dblYTDTotals, SubCat1, SubCat2, SubCat3, SubCat4, SubCat5, SubCat6, SubCat7, SubCat8, SubCat9, SubCat10, SubCat11, SubCat12, SubCat13, SubCat14, SubCat15, SubCat16, SubCat17, SubCat18, SubCat19, SubCat20, CheckArray " _
+             & " FROM tblAnnualTotals "
+            SQLCmd = New OleDbCommand(mySQL, Connector)
+            daOldAnnualTotals.SelectCommand = SQLCmd
+            cb = New OleDbCommandBuilder(daOldAnnualTotals)
+
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, CStr(strTableName + " DataAdapter Config Error"))
+
+        End Try
+    End Sub
+
+
+    ''' <summary>
+    ''' Table names must match a Case exactly, and any other name leaves da Nothing, whose
+    ''' NullReferenceException is not caught here. The first column becomes an autoincrement key
+    ''' seeded at 1, which the Convert functions use to number loaded rows.
+    ''' </summary>
+    Public Sub FillNewTable(ByRef dt As DataTable, ByVal intRetVal As Integer, ByVal sTableName As String)
+        Dim da As OleDbDataAdapter
+        Dim PriKey(0) As DataColumn
+        Select Case sTableName
+            Case "tblFlightLog"
+                da = daFlightLog
+                dt.TableName = sTableName
+            Case "tblAcftType"
+                da = daAcftType
+                dt.TableName = sTableName
+            Case "tblUserPref"
+                da = daUserPref
+                dt.TableName = sTableName
+            Case "tblAuxFlightTime"
+                da = daAuxTime
+                dt.TableName = sTableName
+            Case "tblFlightTimeType"
+                da = daFTimeType
+                dt.TableName = sTableName
+            Case "tblAuxPresets"
+                da = daAuxPresets
+                dt.TableName = sTableName
+            Case "tblAuxToPreset"
+                da = daAuxToPreset
+                dt.TableName = sTableName
+            Case "tblEventAcc"
+                da = daEventAcc
+                dt.TableName = sTableName
+            Case "tblICAO"
+                da = daICAO
+                dt.TableName = sTableName
+            Case "tblAcftTails"
+                da = daAcftTails
+                dt.TableName = sTableName
+            Case "tblEventInfo"
+                da = daEventInfo
+                dt.TableName = sTableName
+            Case "tblOPRData"
+                da = daOPR
+                dt.TableName = sTableName
+            Case "tblInitialTimes"
+                da = daInitialTimes
+                dt.TableName = sTableName
+        End Select
+
+
+        Try
+
+            ' Filled rows are left Unchanged, so a later Update writes only rows added or edited
+            ' afterwards.
+            da.AcceptChangesDuringFill = True
+            da.FillSchema(dt, SchemaType.Source)
+
+            PriKey(0) = dt.Columns(0)
+
+            PriKey(0).AutoIncrement = True
+
+
+            PriKey(0).AutoIncrementSeed = 1
+            PriKey(0).AutoIncrementStep = 1
+
+            dt.PrimaryKey = PriKey
+
+            intRetVal = da.Fill(dt)
+
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, CStr(dt.TableName + "Fill Error"))
+        End Try
+    End Sub
+
+
+    ''' <summary>
+    ''' Names must match a Case exactly, including the capital L in "tblAuxFLightTime", and any
+    ''' other name leaves da Nothing.
+    ''' </summary>
+    Public Sub FillOldTable(ByRef dt As DataTable, ByVal intRetVal As Integer, ByVal sTableName As String)
+
+        Dim da As OleDbDataAdapter
+
+        Select Case sTableName
+            Case "tblAcftType"
+                da = daOldAcftType
+                dt.TableName = sTableName
+            Case "tblAnnualTotals"
+                da = daOldAnnualTotals
+                dt.TableName = sTableName
+            Case "tblAuxFLightTime"
+                da = daOldAuxTime
+                dt.TableName = sTableName
+            Case "tblEventAcc"
+                da = daOldEventAcc
+                dt.TableName = sTableName
+            Case "tblEventInfo"
+                da = daOldEventInfo
+                dt.TableName = sTableName
+            Case "tblFlightLogPPC"
+                da = daOldFlightLog
+                dt.TableName = sTableName
+            Case "tblICAO"
+                da = daOldICAO
+                dt.TableName = sTableName
+            Case "tblOPRData"
+                da = daOldOPR
+                dt.TableName = sTableName
+            Case "tblUserPref"
+                da = daOldUserPref
+                dt.TableName = sTableName
+        End Select
+
+        Try
+
+            da.AcceptChangesDuringFill = True
+            da.FillSchema(dt, SchemaType.Source)
+
+
+
+            intRetVal = da.Fill(dt)
+
+        Catch ex As OleDbException
+
+            MsgBox(ex.Message, MsgBoxStyle.Critical, CStr(dt.TableName + "Fill Error"))
+
+        End Try
+
+    End Sub
+
+
+    ''' <summary>
+    ''' DBNull and blank values give 0, and a value CType cannot convert gives 2. Other values are
+    ''' rounded to the nearest integer, with halves going to even.
+    ''' </summary>
+    Public Function MakeInt(ByVal varVariant As Object) As Integer
+        'Purpose: Null safe conversion to integer
+
+        If IsDBNull(varVariant) Then
+            Return 0
+        ElseIf Trim(varVariant) = "" Then
+            Return 0
+        End If
+        ' The first conversion only detects failure, and the Return converts again.
+        Try
+            Dim mvarTemp As Integer
+            mvarTemp = CType(varVariant, Integer)
+        Catch ex As Exception
+            Return 2
+        End Try
+        Return CType(varVariant, Integer)
+    End Function
+
+
+    Public Function ConverttblFlightLog(ByVal dtOld As DataTable, ByVal dtNew As DataTable, ByRef sb As StatusBar) As Boolean
+
+        Dim intRetVal As Integer
+        Dim objRow(13) As Object
+        Dim RowC As DataRow
+
+        'set up other tables
+        Dim dtAcftTails As New DataTable
+        Dim dtAuxTime As New DataTable
+        Dim dtOldAuxTime As New DataTable
+        FillNewTable(dtAcftTails, intRetVal, "tblAcftTails")
+
+        FillNewTable(dtAuxTime, intRetVal, "tblAuxFlightTime")
+        FillOldTable(dtOldAuxTime, intRetVal, "tblAuxFLightTime")
+
+        Dim ctr As Integer = 1
+
+        ' BeginLoadData suspends constraint checks and index upkeep during the bulk load.
+        ' AcceptChanges comes first so that only rows loaded below are Added and get inserted by
+        ' Update.
+        dtNew.BeginLoadData()
+        dtNew.AcceptChanges()
+
+        Try
+            Dim cnt As Integer = 1
+            Dim cnt1 As Integer = dtOld.Rows.Count
+
+            For Each RowO As DataRow In dtOld.Rows
+
+                ' The new EventID comes from the table's autoincrement, so each gap in the old
+                ' EventIDs is filled with a placeholder row marked in Crew. For example, ctr = 3
+                ' and old ID 6 adds rows 3, 4 and 5, so the real row lands on 6. Old rows must
+                ' arrive in ascending ID order, which is why the old query sorts by EventID. A
+                ' repeated or lower ID adds no filler and shifts every later key.
+                If ctr < RowO(0) Then
+                    For tempCtr As Integer = ctr To RowO(0) - 1
+                        objRow(11) = "DELETEMETSE"
+                        RowC = dtNew.LoadDataRow(objRow, False)
+                        ctr += 1
+                    Next
+                End If
+                objRow(1) = RowO(1)
+                objRow(2) = RowO(2)
+                objRow(3) = RowO(3)
+                objRow(5) = RowO(5)
+
+                'PROBLEM WHICH OTHERS CAUSED...MOVED FOR AIRCRAFT TAILS
+
+                Dim DelAcft As New AcftType
+                DelAcft.id = CInt(objRow(5))
+
+                ' The old log keeps the tail as text, while the new log stores the tail row's key.
+                ' Tails are looked up per aircraft type, so the same tail number under two types
+                ' becomes two tail rows.
+                Dim rowView As DataView = _
+                    New DataView(dtAcftTails, "AcftTypeID = " & CStr(DelAcft.id), _
+                    "TailNum", DataViewRowState.CurrentRows)
+                Dim iFind As Integer = rowView.Find(RowO(4))
+                Dim myAc As New Acft
+                ' A missing tail is written to the database at once and stays in dtAcftTails, and
+                ' the view sees it live, so later flights with the same tail and type reuse it.
+                ' CInt on a null type or CDate on a null date throws and stops the whole
+                ' conversion.
+                If iFind = -1 Then
+                    myAc.TailNum = CStr(RowO(4))
+                    myAc.AcftTypeID = DelAcft.id
+                    myAc.id = -1
+                    myAc = AddUpdateTail(myAc, dtAcftTails, CDate(objRow(1)))
+                Else
+                    myAc.id = CInt(rowView(iFind).Row(0))
+                End If
+
+                objRow(4) = myAc.id
+
+                'END PROBLEM
+
+                objRow(6) = RowO(6)
+                objRow(7) = RowO(7)
+                objRow(8) = RowO(8)
+                objRow(9) = RowO(9)
+                objRow(11) = RowO(15)
+                objRow(12) = RowO(16)
+                ' The arguments are commander, SIC and deadhead (old columns 14, 18 and 17), in
+                ' the order of cmdConvert's precedence.
+                objRow(10) = cmdConvert(RowO(14), RowO(18), RowO(17))
+                objRow(13) = RowO(19)
+
+                RowC = dtNew.LoadDataRow(objRow, False)
+                ctr += 1
+
+                'PROBLEM WHICH OTHERS CAUSED...MOVED FOR AUX FLIGHT TIME
+
+
+                Dim DelCtr As Integer = MakeInt(RowC(0))
+                Dim rowViewAux As DataView = _
+                    New DataView(dtAuxTime, "EventID = " & CStr(DelCtr), _
+                    "TimeTypeID", DataViewRowState.CurrentRows)
+                ' Night and IFR come from the old flight row itself (columns 12 and 13), not from
+                ' the old aux table. They map to tblFlightTimeType IDs 6 and 7.
+                Dim intFind As Integer = rowViewAux.Find(6)
+                Dim att As New AuxTimeType
+                att.id = 6
+                att.Concurrent = True
+                att.Name = "Night"
+                ' MakeInt rounds to the nearest integer with halves going to even, so only values
+                ' that round to 1 or more are copied. For example, 0.4 is skipped and 2.5 becomes
+                ' 2.
+                If MakeInt(RowO(12)) > 0 Then AddUpdateAux(intFind, DelCtr, att, RowO(12), dtAuxTime)
+                intFind = rowViewAux.Find(7)
+                att.id = 7
+                att.Name = "IFR"
+                If MakeInt(RowO(13)) > 0 Then AddUpdateAux(intFind, DelCtr, att, RowO(13), dtAuxTime)
+                sb.Text = "Converting record " & CStr(cnt) & " of " & CStr(cnt1) & " from Flight Log Table."
+                cnt += 1
+
+                Dim rowView2 As DataView = New DataView(dtOldAuxTime, _
+                    "EventID = " & CStr(DelCtr), "AuxFlightTimeID", DataViewRowState.CurrentRows)
+
+                For ctr1 As Integer = rowView2.Count - 1 To 0 Step -1
+
+                    ' This is reset to -1 so every old aux value below is added as a new row
+                    ' rather than updating an existing one.
+                    intFind = -1
+                    ' The att.id values are the tblFlightTimeType IDs seeded in MakeNewDB, and 14
+                    ' and 15 get names only when copyCustomTimeType adds them. The Row indexes
+                    ' follow the column list in SetupOldAdapters, from 2 = dblXCountry to 14 =
+                    ' dblCustom02.
+                    att.id = 9 '"X-Countrytime", dblXCountry
+
+                    If MakeInt(rowView2(0).Row(2)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(2), dtAuxTime)
+
+                    att.id = 10 '"Solo", dblSolo
+
+                    If MakeInt(rowView2(0).Row(3)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(3), dtAuxTime)
+
+
+                    att.id = 12 '"Formation", dblFormation
+
+                    If MakeInt(rowView2(0).Row(4)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(4), dtAuxTime)
+
+
+                    att.id = 4 '"Evaluator", dblEvaluatorTime
+
+                    If MakeInt(rowView2(0).Row(5)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(5), dtAuxTime)
+
+
+                    att.id = 3 '"Instructor", dblIPTime
+
+                    If MakeInt(rowView2(0).Row(6)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(6), dtAuxTime)
+
+
+                    att.id = 1 '"Primary", dblPrimaryTime
+
+                    If MakeInt(rowView2(0).Row(7)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(7), dtAuxTime)
+
+
+                    att.id = 2 '"Secondary", dblSecondaryTime
+
+                    If MakeInt(rowView2(0).Row(8)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(8), dtAuxTime)
+
+
+                    att.id = 11 '"Sim IFR",dblSimIFR
+
+                    If MakeInt(rowView2(0).Row(9)) > 0 Then _
+                    AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(9), dtAuxTime)
+
+
+                    att.id = 8 '"DualRecvd", dblDualREceived
+
+                    If MakeInt(rowView2(0).Row(10)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(10), dtAuxTime)
+
+
+                    att.id = 13 '"Simulator", dblSimulator
+
+                    If MakeInt(rowView2(0).Row(11)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(11), dtAuxTime)
+
+
+                    att.id = 5 '"Other", dblOther
+
+                    If MakeInt(rowView2(0).Row(12)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(12), dtAuxTime)
+
+
+                    att.id = 14 '"Custom 01", dblCustom01
+
+                    If MakeInt(rowView2(0).Row(13)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(13), dtAuxTime)
+
+
+                    att.id = 15 '"Custom 02", dblCustom02
+
+                    If MakeInt(rowView2(0).Row(14)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(14), dtAuxTime)
+
+                Next
+
+            Next
+
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert FlightLog row Error")
+            Return False
+        End Try
+
+        dtNew.EndLoadData()
+
+        Try
+            daFlightLog.Update(dtNew)
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Save FlightLog table Error")
+            Return False
+        End Try
+
+        ' The table is reloaded so the placeholders carry database keys, and then every row whose
+        ' Crew holds the marker is deleted. Deleting by descending index keeps the remaining view
+        ' indexes valid. Errors in this block are not reported, and the function still returns
+        ' True.
+        Try
+            dtNew.Rows.Clear()
+            daFlightLog.Fill(dtNew)
+            Dim view As DataView = New DataView(dtNew)
+            view.Sort = "Crew"
+            Dim rowFilter As String = "(Crew = 'DELETEMETSE')"
+            view.RowFilter = rowFilter
+            For i As Integer = view.Count - 1 To 0 Step -1
+
+                view.Delete(i)
+
+            Next
+            view.Dispose()
+            dtNew.EndLoadData()
+
+            daFlightLog.Update(dtNew)
+
+        Catch ex As Exception
+        End Try
+
+        Return True
+
+    End Function
+
+    Public Function ConverttblAcftType(ByVal dtOld As DataTable, ByVal dtNew As DataTable) As Boolean
+
+        Dim InptBox As String
+        Dim CountThis As Integer
+        Dim objRow(13) As Object
+        Dim RowC As DataRow
+
+
+        dtNew.BeginLoadData()
+        dtNew.AcceptChanges()
+
+        Try
+
+            Dim ctr As Integer = 1
+            For Each RowO As DataRow In dtOld.Rows
+
+                ' This is the same key-preserving padding as in the flight log. Filler rows must
+                ' satisfy every NOT NULL column, so each gets the made-up Name "DTSE" plus its
+                ' number and carries the marker in LongName (objRow(6)), which the cleanup below
+                ' deletes by.
+                If ctr < RowO(0) Then
+                    For tempctr As Integer = ctr To RowO(0) - 1
+                        objRow(7) = "DELETEMETSE"
+                        objRow(4) = 1
+                        objRow(11) = True
+                        objRow(8) = True
+                        objRow(9) = True
+                        objRow(6) = "DELETEMETSE"
+                        objRow(10) = True
+                        objRow(1) = "DTSE" & CStr(ctr)
+                        objRow(3) = PropType.Jet
+                        objRow(13) = True
+                        objRow(12) = 1
+                        objRow(5) = 1
+                        objRow(2) = 0
+                        RowC = dtNew.LoadDataRow(objRow, False)
+                        ctr += 1
+                    Next
+                End If
+
+                ' The old column layout is 1 name, 2 heavy, 3 multi-engine, 4 turbine, 5 high
+                ' performance, 6 turboprop, 7 retractable, 8 military, 9 fighter, 10 long name, 11
+                ' maker and 12 seat config.
+                objRow(7) = RowO(11)
+                ' Only multi-engine types prompt for an engine count. The reply passes through
+                ' MakeInt, so a blank or cancelled box gives 0 and a non-number gives 2.
+                If RowO(3) Then
+                    InptBox = InputBox("How many engines does " & RowO(1) & " have?", _
+                                       "Enter Number of Engines", "2")
+                    objRow(4) = MakeInt(InptBox)
+                Else
+                    objRow(4) = 1
+                End If
+                objRow(11) = RowO(9)
+                objRow(8) = RowO(2)
+                objRow(9) = RowO(5)
+                objRow(6) = RowO(10)
+                objRow(10) = RowO(8)
+                objRow(1) = RowO(1)
+                If RowO(4) Then
+                    objRow(3) = PropType.Jet
+                End If
+                ' Turboprop is checked after turbine, so a type flagged as both ends up as
+                ' Turboprop.
+                If RowO(6) Then
+                    objRow(3) = PropType.Turboprop
+                End If
+                objRow(13) = RowO(7)
+
+                ' Old seat config codes are remapped as 0 → 1, 1 → 2, 2 → 0 and anything else → 1.
+                CountThis = MakeInt(RowO(12))
+
+                Select Case CountThis
+
+                    Case 0
+
+                        CountThis = 1
+
+                    Case 1
+
+                        CountThis = 2
+
+                    Case 2
+
+                        CountThis = 0
+
+                    Case Else
+
+                        CountThis = 1
+
+                End Select
+                objRow(5) = CountThis
+
+
+                ' Wing is always written as 0.
+                objRow(2) = 0
+                RowC = dtNew.LoadDataRow(objRow, False)
+                ctr += 1
+
+            Next
+
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert Aircraft row Error")
+            Return False
+        End Try
+
+        dtNew.EndLoadData()
+
+        Try
+            daAcftType.Update(dtNew)
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Save Aircraft table Error")
+            Return False
+        End Try
+
+        ' This is the same reload-and-delete step, keyed on LongName. Here failures are reported
+        ' and return False.
+        Try
+            dtNew.Rows.Clear()
+            daAcftType.Fill(dtNew)
+            Dim view As DataView = New DataView(dtNew)
+            view.Sort = "LongName"
+            Dim rowFilter As String = "(LongName = 'DELETEMETSE')"
+            view.RowFilter = rowFilter
+            For i As Integer = view.Count - 1 To 0 Step -1
+
+                view.Delete(i)
+
+            Next
+            view.Dispose()
+            dtNew.EndLoadData()
+            daAcftType.Update(dtNew)
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Update Aircraft table Error")
+            Return False
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Save Updated Aircraft table Error")
+            Return False
+
+        End Try
+
+        Return True
+    End Function
+
+
+    Public Function ConvertInitialTimes(ByVal dtOld As DataTable, ByVal dtNew As DataTable) As Boolean
+
+        Dim RowC As DataRow
+
+        Dim objRow(5) As Object
+        Dim InitCT As CmdType
+
+
+        dtNew.BeginLoadData()
+        dtNew.AcceptChanges()
+
+        Try
+
+            For Each RowO As DataRow In dtOld.Rows
+
+                ' Character p of CheckArray (column 23) sets AddForTotal for the value in column p
+                ' + 3. For example, p = 3 reads column 6 as Night and p = 19 reads column 22 as
+                ' Cargo.
+                For tempCtr As Int16 = 3 To 19
+
+
+                    Dim boo As Boolean
+
+                    ' MakeBoolean turns "1" into True and "0" or a blank into False. Positions
+                    ' past the end of CheckArray give an empty string and so False.
+                    If MakeBoolean(Mid(RowO(23), tempCtr, 1)) Then boo = True Else boo = False
+
+                    'PROBLEM
+                    objRow(4) = boo
+
+                    Select Case tempCtr
+                        Case 3
+                            objRow(2) = NewAuxTime.Night
+                            objRow(5) = MakeInt(RowO(6))
+
+                        Case 4
+                            objRow(2) = NewAuxTime.IFR
+                            objRow(5) = MakeInt(RowO(7))
+
+                        Case 5
+                            objRow(2) = NewAuxTime.XCountry
+                            objRow(5) = MakeInt(RowO(8))
+
+                        Case 6
+                            objRow(2) = NewAuxTime.Solo
+                            objRow(5) = MakeInt(RowO(9))
+
+                        Case 7
+                            objRow(2) = NewAuxTime.DualR
+                            objRow(5) = MakeInt(RowO(10))
+
+                        Case 8
+                            objRow(2) = NewAuxTime.SimIFR
+                            objRow(5) = MakeInt(RowO(11))
+
+                        Case 9
+                            objRow(2) = NewAuxTime.Formation
+                            objRow(5) = MakeInt(RowO(12))
+
+                        Case 10
+                            objRow(2) = NewAuxTime.Simulator
+                            objRow(5) = MakeInt(RowO(13))
+
+                        Case 11
+                            objRow(2) = NewAuxTime.Cust01
+                            objRow(5) = MakeInt(RowO(14))
+
+                        Case 12
+                            objRow(2) = NewAuxTime.Cust02
+                            objRow(5) = MakeInt(RowO(15))
+
+                        Case 13
+                            objRow(2) = NewAuxTime.Primary
+                            objRow(5) = MakeInt(RowO(16))
+
+                        Case 14
+                            objRow(2) = NewAuxTime.Secondary
+                            objRow(5) = MakeInt(RowO(17))
+
+                        Case 15
+                            objRow(2) = NewAuxTime.Instructor
+                            objRow(5) = MakeInt(RowO(18))
+
+                        Case 16
+                            objRow(2) = NewAuxTime.Evaluator
+                            objRow(5) = MakeInt(RowO(19))
+
+                        Case 17
+                            objRow(2) = NewAuxTime.Other
+                            objRow(5) = MakeInt(RowO(20))
+
+                        Case 18
+                            objRow(2) = NewAuxTime.Pax
+                            objRow(5) = MakeInt(RowO(21))
+
+                        Case 19
+                            objRow(2) = NewAuxTime.Cargo
+                            objRow(5) = MakeInt(RowO(22))
+
+                    End Select
+
+                    objRow(0) = RowO(3)
+
+                    ' A column 1 value of 1, 2 or 0 selects PIC, SIC or None. Any other value
+                    ' keeps the command type from the previous pass.
+                    Select Case RowO(1)
+                        Case 1
+                            InitCT = CmdType.PIC
+                        Case 2
+                            InitCT = CmdType.SIC
+                        Case 0
+                            InitCT = CmdType.None
+
+                    End Select
+                    objRow(1) = RowO(3)
+                    objRow(3) = InitCT
+                    ' delctr is never assigned, so objRow(0) is Nothing and the key comes from the
+                    ' table's autoincrement. The RowO(3) assignment above is overwritten here.
+                    Dim delctr As DBNull
+                    objRow(0) = delctr
+                    ' One row is written per time category with a positive value, so a zero or
+                    ' blank total produces no row.
+                    If MakeInt(objRow(5)) > 0 Then
+                        RowC = dtNew.LoadDataRow(objRow, False)
+                    End If
+                Next
+
+            Next
+
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert Initial Times row Error")
+            Return False
+        End Try
+
+        dtNew.EndLoadData()
+
+        Try
+            daInitialTimes.Update(dtNew)
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Save Initial Times table Error")
+            Return False
+        End Try
+        Return True
+
+    End Function
+
+
+    Public Function ConvertEvents(ByVal dtOld As DataTable, ByVal dtNew As DataTable) As Boolean
+
+        Dim boolPrimary As Int16 = 1
+        Dim RowC As DataRow
+        Dim objRow(5) As Object
+
+
+        dtNew.BeginLoadData()
+        dtNew.AcceptChanges()
+
+        Try
+
+            For Each RowO As DataRow In dtOld.Rows
+                ' Keys are copied as they stand, so EventID points at the right flight only
+                ' because ConverttblFlightLog kept the old EventIDs.
+                objRow(0) = RowO(0)
+                objRow(1) = RowO(1)
+                objRow(2) = RowO(2)
+                objRow(3) = RowO(3)
+                objRow(4) = RowO(4)
+                Dim newSeat As Int16 = 1
+                boolPrimary = MakeInt(RowO(5))
+
+                ' Seat codes use the same remap as aircraft seat config (0 → 1, 1 → 2, 2 → 0), but
+                ' unknown codes become 2 here instead of 1.
+                Select Case boolPrimary
+                    Case 0
+                        newSeat = 1
+                    Case 1
+                        newSeat = 2
+                    Case 2
+                        newSeat = 0
+                    Case Else
+                        newSeat = 2
+
+                End Select
+
+                objRow(5) = newSeat
+                RowC = dtNew.LoadDataRow(objRow, False)
+            Next
+
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert Events row Error")
+            Return False
+
+        End Try
+
+        dtNew.EndLoadData()
+        Try
+            daEventAcc.Update(dtNew)
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Save Events table Error")
+            Return False
+        End Try
+
+        Return True
+
+    End Function
+
+
+    Public Function ConvertICAO(ByVal dtOld As DataTable, ByVal dtNew As DataTable) As Boolean
+        Dim RowC As DataRow
+        Dim objRow(3) As Object
+
+
+        dtNew.BeginLoadData()
+        dtNew.AcceptChanges()
+
+        Try
+
+            Dim ctr As Integer = 1
+
+            For Each RowO As DataRow In dtOld.Rows
+                If ctr < RowO(0) Then
+                    For tempCtr As Integer = ctr To RowO(0) - 1
+                        ' tblICAO.ICAO is UNIQUE, so each filler gets a numbered code, and the
+                        ' marker goes in AirportName. The filler copies DateLast from the next
+                        ' real row.
+                        objRow(1) = "DELETEMETSE" & CStr(ctr)
+                        objRow(2) = RowO(2)
+                        objRow(3) = "DELETEMETSE"
+                        RowC = dtNew.LoadDataRow(objRow, False)
+                        ctr += 1
+                    Next
+                End If
+                ' Only ICAO, DateLast and AirportName are copied, and the old LatLong column is
+                ' not.
+                objRow(1) = RowO(1)
+                objRow(2) = RowO(2)
+                objRow(3) = RowO(3)
+                RowC = dtNew.LoadDataRow(objRow, False)
+                ctr += 1
+            Next
+
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert Airport row Error")
+            Return False
+
+        End Try
+
+        dtNew.EndLoadData()
+
+        Try
+            daICAO.Update(dtNew)
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Save Airport table Error")
+            Return False
+        End Try
+        ' Errors in this cleanup are shown, but the function still returns True.
+        Try
+            dtNew.Rows.Clear()
+            daICAO.Fill(dtNew)
+            Dim view As DataView = New DataView(dtNew)
+            view.Sort = "AirportName"
+            Dim rowFilter As String = "(AirportName = 'DELETEMETSE')"
+            view.RowFilter = rowFilter
+            For i As Integer = view.Count - 1 To 0 Step -1
+
+                view.Delete(i)
+
+            Next
+            view.Dispose()
+            dtNew.EndLoadData()
+            daICAO.Update(dtNew)
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Update Airport table Error")
+
+
+        End Try
+
+        Return True
+    End Function
+
+
+    Public Function ConvertOPRData(ByVal dtOld As DataTable, ByVal dtNew As DataTable) As Boolean
+
+        Dim RowC As DataRow
+        Dim objRow(3) As Object
+
+        dtNew.BeginLoadData()
+        dtNew.AcceptChanges()
+
+        Try
+
+            For Each RowO As DataRow In dtOld.Rows
+                ' Keys are copied as they stand, so EventID matches a flight only because the
+                ' flight log kept its old EventIDs.
+                objRow(0) = RowO(0)
+                objRow(1) = RowO(1)
+                objRow(2) = RowO(2)
+                objRow(3) = RowO(3)
+                RowC = dtNew.LoadDataRow(objRow, False)
+            Next
+
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert Load Info Error")
+            Return False
+
+        End Try
+
+        dtNew.EndLoadData()
+        Try
+            daOPR.Update(dtNew)
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Save Load Info Error")
+            Return False
+        End Try
+
+        Return True
+    End Function
+
+
+    Public Function ConvertEventInfo(ByVal dtOld As DataTable, ByVal dtNew As DataTable) As Boolean
+
+        Dim RowC As DataRow
+        Dim objRow(3) As Object
+
+        dtNew.BeginLoadData()
+        dtNew.AcceptChanges()
+
+        Try
+
+            For Each RowO As DataRow In dtOld.Rows
+                Dim cntry As Integer = 1
+                objRow(0) = RowO(0)
+                objRow(1) = RowO(1)
+                objRow(2) = RowO(2)
+                objRow(3) = RowO(3)
+
+                RowC = dtNew.LoadDataRow(objRow, False)
+            Next
+
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert Event Info Error")
+            Return False
+
+        End Try
+
+        dtNew.EndLoadData()
+        Try
+            daEventInfo.Update(dtNew)
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Save Event Info Error")
+            Return False
+        End Try
+
+        Return True
+    End Function
+
+    Public Function ConvertUserPref(ByVal dtOld As DataTable, ByVal dtNew As DataTable) As Boolean
+
+        Dim RowC As DataRow
+        Dim objRow(2) As Object 'A REFERENCE TO THE NEW COLUMNT STRUCTURE
+        dtNew.BeginLoadData()
+        dtNew.AcceptChanges()
+        'First get any AuxTime preferences...a straight transfer
+
+        Try
+            For Each RowO As DataRow In dtOld.Rows
+                ' New IDs follow insert order, not PrefID. PrefIDs below 10 are copied first, and
+                ' 9 also falls in the range of the next loop, so it is written twice.
+                If RowO(0) < 10 Then
+
+                    ' objRow(0) and objRow(1) stay Nothing, so the key is assigned by
+                    ' autoincrement and PrefName is left null.
+                    objRow(2) = RowO(1)
+                    RowC = dtNew.LoadDataRow(objRow, False)
+
+                End If
+
+            Next
+
+            'Now add the change for the Annual Total.  Changing from an array to members using "Custom Annual Total.
+
+            Dim strAnnTotals As String
+
+            For Each RowO As DataRow In dtOld.Rows
+
+                ' Rows 9 to 20 hold old annual-total settings. The first '?' moves one place
+                ' right, swapping with the character after it, and the digit before it becomes 1
+                ' if it was 0 and 3 otherwise. For example, "A0?5" becomes "A15?". A non-digit
+                ' before the '?' makes the comparison throw and aborts the conversion.
+                If RowO(0) > 8 And RowO(0) < 21 Then
+
+                    strAnnTotals = RowO(1)
+
+                    For ctr As Int16 = 1 To Len(strAnnTotals)
+
+                        If Mid(strAnnTotals, ctr, 1) = "?" Then
+
+                            If Mid(strAnnTotals, ctr - 1, 1) = 0 Then
+                                Mid(strAnnTotals, ctr - 1, 1) = 1
+                            Else
+                                Mid(strAnnTotals, ctr - 1, 1) = 3
+                            End If
+                            Mid(strAnnTotals, ctr, 1) = Mid(RowO(1), ctr + 1, 1)
+                            Mid(strAnnTotals, ctr + 1, 1) = "?"
+
+                            Exit For
+
+                        End If
+                    Next
+
+                    ' The changed text is also written back into the old row in dtOld.
+                    RowO(1) = strAnnTotals
+
+                    objRow(2) = RowO(1)
+                    RowC = dtNew.LoadDataRow(objRow, False)
+
+                End If
+
+            Next
+
+            ' Four fixed preference rows are appended after the annual-total rows and take the
+            ' next IDs.
+            objRow(2) = "24-Hour>8+031"
+
+            RowC = dtNew.LoadDataRow(objRow, False)
+
+            objRow(2) = "7-Day>30+031"
+
+            RowC = dtNew.LoadDataRow(objRow, False)
+
+            objRow(2) = "30-Day>100+031"
+
+            RowC = dtNew.LoadDataRow(objRow, False)
+
+            objRow(2) = "365-Day>1000+031"
+
+            RowC = dtNew.LoadDataRow(objRow, False)
+
+
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert User Preference row Error")
+
+            Return False
+
+        End Try
+
+        dtNew.EndLoadData()
+
+        Try
+            daUserPref.Update(dtNew)
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Save User Preference Error")
+
+            Return False
+
+        End Try
+
+        'Now certain old preferences are classified as time preferences and the values need to be 
+        'changed based upon the name
+
+        Dim tempText1 As String
+        Dim tempText2 As String
+        Dim tempText3 As String
+        Dim tempText4 As String
+        Dim tempText5 As String
+        Dim tempText6 As String
+        Dim tempText7 As String
+        Dim tempText8 As String
+
+        dtNew.Rows.Clear()
+        daUserPref.Fill(dtNew)
+
+        Try
+            For Each RowC In dtNew.Rows
+
+                ' All eight values are read before any is written, because the loop below swaps
+                ' them: rows 10 to 13 take the values of 14 to 17, and 14 to 17 take those of 10
+                ' to 13. This relies on the earlier passes having produced IDs 10 to 17 in that
+                ' order.
+                Select Case RowC(0)
+
+                    Case 10
+                        tempText1 = RowC(2)
+                    Case 11
+                        tempText2 = RowC(2)
+                    Case 12
+                        tempText3 = RowC(2)
+                    Case 13
+                        tempText4 = RowC(2)
+                    Case 14
+                        tempText5 = RowC(2)
+                    Case 15
+                        tempText6 = RowC(2)
+                    Case 16
+                        tempText7 = RowC(2)
+                    Case 17
+                        tempText8 = RowC(2)
+
+                End Select
+
+            Next
+
+
+            dtNew.BeginLoadData()
+            dtNew.AcceptChanges()
+
+            ' LoadDataRow with an existing key updates that row in place, so these become updates
+            ' rather than new rows.
+            For Each RowC In dtNew.Rows
+
+                Select Case RowC(0)
+                    Case 10
+                        objRow(0) = RowC(0)
+                        objRow(2) = tempText5
+                        RowC = dtNew.LoadDataRow(objRow, False)
+                    Case 11
+                        objRow(0) = RowC(0)
+                        objRow(2) = tempText6
+                        RowC = dtNew.LoadDataRow(objRow, False)
+                    Case 12
+                        objRow(0) = RowC(0)
+                        objRow(2) = tempText7
+                        RowC = dtNew.LoadDataRow(objRow, False)
+                    Case 13
+                        objRow(0) = RowC(0)
+                        objRow(2) = tempText8
+                        RowC = dtNew.LoadDataRow(objRow, False)
+                    Case 14
+                        objRow(0) = RowC(0)
+                        objRow(2) = tempText1
+                        RowC = dtNew.LoadDataRow(objRow, False)
+                    Case 15
+                        objRow(0) = RowC(0)
+                        objRow(2) = tempText2
+                        RowC = dtNew.LoadDataRow(objRow, False)
+                    Case 16
+                        objRow(0) = RowC(0)
+                        objRow(2) = tempText3
+                        RowC = dtNew.LoadDataRow(objRow, False)
+                    Case 17
+                        objRow(0) = RowC(0)
+                        objRow(2) = tempText4
+                        RowC = dtNew.LoadDataRow(objRow, False)
+
+                End Select
+
+            Next
+
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Adjust User Preference Error")
+
+            Return False
+
+        End Try
+
+        Try
+            daUserPref.Update(dtNew)
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Save User Preference Error")
+            Return False
+
+        End Try
+
+
+        Return True
+
+    End Function
+
+    Public Function copyCustomTimeType(ByVal dtOld As DataTable, ByVal dtNew As DataTable) As Boolean
+        Dim RowC As DataRow
+        Dim objRow(3) As Object
+        dtNew.BeginLoadData()
+        dtNew.AcceptChanges()
+        Try
+
+            ' This adds time types 14 and 15, named from the seventh and eighth rows of dtOld,
+            ' with SortOrder equal to the ID and Concurrent True (-1). These are the IDs used for
+            ' the old custom columns. A dtOld with fewer than eight rows throws and returns False.
+            objRow(0) = 14
+            objRow(1) = dtOld.Rows(6)(1)
+            objRow(2) = 14
+            objRow(3) = -1
+
+            RowC = dtNew.LoadDataRow(objRow, False)
+
+            objRow(0) = 15
+            objRow(1) = dtOld.Rows(7)(1)
+            objRow(2) = 15
+            objRow(3) = -1
+
+            RowC = dtNew.LoadDataRow(objRow, False)
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert TimeUser Preference row Error")
+
+            Return False
+
+        End Try
+
+        dtNew.EndLoadData()
+
+        Try
+            daFTimeType.Update(dtNew)
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Save Time User Preference Error")
+
+            Return False
+
+        End Try
+
+        Return True
+
+    End Function
+
+
+    Public Function AddUpdateTail(ByVal ac As Acft, ByVal dtAcftTails As DataTable, ByVal dlf As Date) As Acft
+
+        Dim RowC As DataRow
+        Dim objRow(5) As Object
+        Dim NullValue As DBNull
+
+        ' A Nothing key lets the table's autoincrement assign one, while an existing id makes
+        ' LoadDataRow update that row.
+        If ac.id = -1 Then objRow(0) = NullValue Else objRow(0) = ac.id
+        objRow(1) = ac.AcftTypeID
+        objRow(2) = ac.TailNum
+        objRow(3) = ac.NoseNum
+        ' An unset Date equals Nothing (1 January 0001), so a new tail takes the flight date as
+        ' last flown and the current UTC time as DateMade.
+        If ac.DateLastFlown = Nothing Then ac.DateLastFlown = dlf
+        objRow(4) = ac.DateLastFlown
+        If ac.YearMade = Nothing Then ac.YearMade = Date.UtcNow
+        objRow(5) = ac.YearMade
+
+        Try
+            dtAcftTails.BeginLoadData()
+            RowC = dtAcftTails.LoadDataRow(objRow, False)
+            dtAcftTails.EndLoadData()
+
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "Tail Convert Error")
+
+        End Try
+
+        Try
+
+            ' The tail is saved immediately so it exists before the next flight looks it up.
+            daAcftTails.Update(dtAcftTails)
+
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Add/Edit AcftTail Error")
+        End Try
+
+        ac.id = RowC(0)
+
+
+        Return ac
+
+    End Function
+
+    Public Function cmdConvert(ByVal bPIC As Object, ByVal bSIC As Object, ByVal bDead As Object) As PICType.CmdType
+
+        ' The precedence is PIC, then SIC, then deadhead. The arguments are late-bound, so each
+        ' must convert to Boolean, and a DBNull throws.
+        If bPIC Then
+
+            Return PICType.CmdType.PIC
+
+        ElseIf bSIC Then
+
+            Return PICType.CmdType.SIC
+
+        ElseIf bDead Then
+
+            Return PICType.CmdType.DeadHead
+
+        Else
+
+            Return PICType.CmdType.None
+
+        End If
+
+    End Function
+    Public Function AddUpdateAux(ByVal auxID As Integer, ByVal EventID As Integer, ByVal att As AuxTimeType, ByVal intMinutes As Integer, ByVal dtAuxTime As DataTable) As Integer
+
+        Dim RowC As DataRow
+        Dim NullValue As DBNull
+
+        Try
+            Dim objRow(3) As Object
+            ' A new row with less than one minute is skipped and -1 is returned, while an existing
+            ' row is written whatever its value.
+            If auxID = -1 Then
+                objRow(0) = NullValue
+                If intMinutes < 1 Then Return -1
+            Else
+                objRow(0) = auxID
+            End If
+
+            objRow(1) = EventID
+            objRow(2) = att.id
+            objRow(3) = intMinutes
+
+            dtAuxTime.BeginLoadData()
+
+
+            RowC = dtAuxTime.LoadDataRow(objRow, False)
+
+            dtAuxTime.EndLoadData()
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Save to Aux Table Error")
+            Return -1
+        End Try
+
+        Try
+            ' Each value is saved on its own, so a flight with many aux times makes one database
+            ' update per value.
+            SaveAuxFlightTime(dtAuxTime)
+        Catch ex As OleDbException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Update AuxTime Error")
+        End Try
+
+        Return RowC(0)
+
+    End Function
+
+    Public Sub SaveAuxFlightTime(ByRef dt As DataTable)
+
+        Try
+            dt.EndLoadData()
+            daAuxTime.Update(dt)
+
+
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Update Aux Time Error")
+
+        End Try
+
+    End Sub
+
+
+    ''' <summary>
+    ''' DBNull and blank strings give False. Other values go through CType, so "True" or "1"
+    ''' converts, and other text throws.
+    ''' </summary>
+    Public Function MakeBoolean(ByVal varVariant As Object) As Boolean
+        'Purpose: Null safe conversion to boolean
+        If Not IsDBNull(varVariant) Then
+            If varVariant.GetType.Equals(GetType(String)) Then
+                If Trim(varVariant) = "" Then
+                    Return False
+                End If
+            End If
+
+            Return CType(varVariant, Boolean)
+        Else
+            Return False
+        End If
+    End Function
+
+End Module
