@@ -774,79 +774,79 @@ Module CreateNewDatabase
                     ' dblCustom02.
                     att.id = 9 '"X-Countrytime", dblXCountry
 
-                    If MakeInt(rowView2(0).Row(2)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(2), dtAuxTime)
+                    If MakeInt(rowView2(ctr1).Row(2)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(2), dtAuxTime)
 
                     att.id = 10 '"Solo", dblSolo
 
-                    If MakeInt(rowView2(0).Row(3)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(3), dtAuxTime)
+                    If MakeInt(rowView2(ctr1).Row(3)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(3), dtAuxTime)
 
 
                     att.id = 12 '"Formation", dblFormation
 
-                    If MakeInt(rowView2(0).Row(4)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(4), dtAuxTime)
+                    If MakeInt(rowView2(ctr1).Row(4)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(4), dtAuxTime)
 
 
                     att.id = 4 '"Evaluator", dblEvaluatorTime
 
-                    If MakeInt(rowView2(0).Row(5)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(5), dtAuxTime)
+                    If MakeInt(rowView2(ctr1).Row(5)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(5), dtAuxTime)
 
 
                     att.id = 3 '"Instructor", dblIPTime
 
-                    If MakeInt(rowView2(0).Row(6)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(6), dtAuxTime)
+                    If MakeInt(rowView2(ctr1).Row(6)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(6), dtAuxTime)
 
 
                     att.id = 1 '"Primary", dblPrimaryTime
 
-                    If MakeInt(rowView2(0).Row(7)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(7), dtAuxTime)
+                    If MakeInt(rowView2(ctr1).Row(7)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(7), dtAuxTime)
 
 
                     att.id = 2 '"Secondary", dblSecondaryTime
 
-                    If MakeInt(rowView2(0).Row(8)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(8), dtAuxTime)
+                    If MakeInt(rowView2(ctr1).Row(8)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(8), dtAuxTime)
 
 
                     att.id = 11 '"Sim IFR",dblSimIFR
 
-                    If MakeInt(rowView2(0).Row(9)) > 0 Then _
-                    AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(9), dtAuxTime)
+                    If MakeInt(rowView2(ctr1).Row(9)) > 0 Then _
+                    AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(9), dtAuxTime)
 
 
                     att.id = 8 '"DualRecvd", dblDualREceived
 
-                    If MakeInt(rowView2(0).Row(10)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(10), dtAuxTime)
+                    If MakeInt(rowView2(ctr1).Row(10)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(10), dtAuxTime)
 
 
                     att.id = 13 '"Simulator", dblSimulator
 
-                    If MakeInt(rowView2(0).Row(11)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(11), dtAuxTime)
+                    If MakeInt(rowView2(ctr1).Row(11)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(11), dtAuxTime)
 
 
                     att.id = 5 '"Other", dblOther
 
-                    If MakeInt(rowView2(0).Row(12)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(12), dtAuxTime)
+                    If MakeInt(rowView2(ctr1).Row(12)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(12), dtAuxTime)
 
 
                     att.id = 14 '"Custom 01", dblCustom01
 
-                    If MakeInt(rowView2(0).Row(13)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(13), dtAuxTime)
+                    If MakeInt(rowView2(ctr1).Row(13)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(13), dtAuxTime)
 
 
                     att.id = 15 '"Custom 02", dblCustom02
 
-                    If MakeInt(rowView2(0).Row(14)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(0).Row(14), dtAuxTime)
+                    If MakeInt(rowView2(ctr1).Row(14)) > 0 Then _
+                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(14), dtAuxTime)
 
                 Next
 
@@ -953,6 +953,7 @@ Module CreateNewDatabase
                 objRow(6) = RowO(10)
                 objRow(10) = RowO(8)
                 objRow(1) = RowO(1)
+                objRow(3) = PropType.Reciprocating
                 If RowO(4) Then
                     objRow(3) = PropType.Jet
                 End If

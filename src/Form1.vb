@@ -22,24 +22,20 @@ Public Class Form1
     End Sub
     Public Sub ConvertDB(ByVal strPath As String)
         Dim odt As New DataTable, dt As New DataTable
-        Dim FileNotFound() As Char
-        ' TrimEnd with a Char array strips any trailing run of the characters P, F, L, 2, '.', m,
-        ' d and b, not the literal suffix. For example, "C:\Data\PFL2.mdb" becomes "C:\Data\",
-        ' because the backslash stops the trim.
-        FileNotFound = CType("PFL2.mdb", Char())
         ' The check is on txtPath, and the sub exits before any new file or adapter is created.
         If Not IO.File.Exists(txtPath.Text.Trim) Then
             MsgBox("Unable to find database, please try again.", MsgBoxStyle.Critical, "File Not Found")
             Exit Sub
         Else
         End If
+        Dim strFolder As String = IO.Path.GetDirectoryName(txtPath.Text.Trim) & IO.Path.DirectorySeparatorChar
 
         StatusBar1.Text = "Creating New Database"
         ' The conversion runs on the UI thread without pumping messages, so each Refresh is needed
         ' or the status text would not repaint until the end.
         StatusBar1.Refresh()
-        If CreateNewDatabase.MakeNewDB(txtPath.Text.TrimEnd(FileNotFound)) Then
-            StatusBar1.Text = "Created new database at " & txtPath.Text.TrimEnd(FileNotFound) & "PFL2.0.mdb"
+        If CreateNewDatabase.MakeNewDB(strFolder) Then
+            StatusBar1.Text = "Created new database at " & strFolder & "PFL2.0.mdb"
         Else
             StatusBar1.Text = "Database creation failed..."
         End If
@@ -47,7 +43,7 @@ Public Class Form1
         ' Both adapter sets must exist before any Fill call. Old ones read the chosen file, and
         ' new ones write to the folder plus "PFL2.0.mdb".
         CreateNewDatabase.SetupOldAdapters(txtPath.Text.Trim)
-        CreateNewDatabase.SetupNewAdapters(txtPath.Text.TrimEnd(FileNotFound) & "PFL2.0.mdb")
+        CreateNewDatabase.SetupNewAdapters(strFolder & "PFL2.0.mdb")
         StatusBar1.Text = "Converting Flight Log Table"
         StatusBar1.Refresh()
         Dim OldTablePpc As Integer

@@ -6,5 +6,8 @@ Namespace My
 
     Partial Friend Class MyApplication
 
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.PFLDatabaseConverter.Form1
+        End Sub
     End Class
 End Namespace
