@@ -22,13 +22,12 @@ Public Class Sample
     ''' <summary>Types the path into the main window and presses Start on its toolbar.</summary>
     Public Function Convert(Optional ByVal path As String = Nothing) As Sample
         Boxes = New Dialogs With {.Reply = "2"}
-        Using window As New PFLDatabaseConverter.Form1
+        Using window As New PFLDatabaseConverter.Form1, answering As Dialogs = Boxes
             window.txtPath.Text = If(path, OldPath)
             GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
                 .Invoke(window.ToolBar1, {New ToolBarButtonClickEventArgs(window.btnStart)})
             Status = window.StatusBar1.Text
         End Using
-        Boxes.Dispose()
         Return Me
     End Function
 
