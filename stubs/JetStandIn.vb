@@ -50,11 +50,7 @@ Namespace Global.System.Data.OleDb
         Friend Function OpenSqlite() As Mono.Data.Sqlite.SqliteConnection
             Dim target As New Mono.Data.Sqlite.SqliteConnectionStringBuilder With {.DataSource = DataSource(ConnectionString), .FailIfMissing = True}
             Dim cn As New Mono.Data.Sqlite.SqliteConnection(target.ConnectionString)
-            Try
-                cn.Open()
-            Catch ex As Mono.Data.Sqlite.SqliteException
-                Throw New OleDbException(ex.Message, ex)
-            End Try
+            cn.Open()
             Return cn
         End Function
     End Class
@@ -91,16 +87,19 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Private Function Run(Of T)(ByVal work As Func(Of Mono.Data.Sqlite.SqliteDataAdapter, T)) As T
-            Using cn As Mono.Data.Sqlite.SqliteConnection = SelectCommand.Connection.OpenSqlite(),
-                  da As New Mono.Data.Sqlite.SqliteDataAdapter(SelectCommand.CommandText, cn)
-                da.AcceptChangesDuringFill = AcceptChangesDuringFill
-                If Builder IsNot Nothing Then Dim sqliteBuilder As New Mono.Data.Sqlite.SqliteCommandBuilder(da)
-                Try
+            Try
+                Using cn As Mono.Data.Sqlite.SqliteConnection = SelectCommand.Connection.OpenSqlite(),
+                      da As New Mono.Data.Sqlite.SqliteDataAdapter(SelectCommand.CommandText, cn)
+                    da.AcceptChangesDuringFill = AcceptChangesDuringFill
+                    ' The SQLite builder hooks itself to the adapter and makes its commands as Update needs them.
+                    If Builder IsNot Nothing Then
+                        Dim commands As New Mono.Data.Sqlite.SqliteCommandBuilder(da)
+                    End If
                     Return work(da)
-                Catch ex As Mono.Data.Sqlite.SqliteException
-                    Throw New OleDbException(ex.Message, ex)
-                End Try
-            End Using
+                End Using
+            Catch ex As Mono.Data.Sqlite.SqliteException
+                Throw New OleDbException(ex.Message, ex)
+            End Try
         End Function
     End Class
 

@@ -1,5 +1,3 @@
-Imports Mono.Data.Sqlite
-
 ''' <summary>
 ''' A fresh folder holding the old-layout sample (stubs/old-layout-sample.sql) as logbook.mdb, with
 ''' any further SQL applied; Convert runs the program's Start on it, and Query reads the new database.
