@@ -38,6 +38,7 @@ Public Class Form1
             StatusBar1.Text = "Created new database at " & strFolder & "PFL2.0.mdb"
         Else
             StatusBar1.Text = "Database creation failed..."
+            Exit Sub
         End If
         StatusBar1.Refresh()
         ' Both adapter sets must exist before any Fill call. Old ones read the chosen file, and
@@ -116,7 +117,8 @@ Public Class Form1
 
     Private Sub btnOld_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOld.Click
         OpenFileDialog1.Filter = "MS Access | *.mdb"
-        OpenFileDialog1.InitialDirectory = txtPath.Text.Trim
+        ' The dialog opens in the folder of the path in the box: all up to its last separator.
+        OpenFileDialog1.InitialDirectory = txtPath.Text.Trim.Substring(0, txtPath.Text.Trim.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
         Select Case OpenFileDialog1.ShowDialog
             Case DialogResult.Cancel
             ' On Cancel the path stays as it was.

@@ -9,6 +9,15 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub WhenTheNewDatabaseCannotBeMadeNothingIsConverted()
+        Dim sample As New Sample
+        IO.Directory.CreateDirectory(sample.NewPath)
+        sample.Convert()
+        Assert.StartsWith("Database Create Error: ", Assert.Single(sample.Boxes.Seen))
+        Assert.Equal("Database creation failed...", sample.Status)
+    End Sub
+
+    <Fact>
     Public Sub AMissingOldTableIsReportedAndTheRestConverted()
         Dim sample = New Sample("DROP TABLE tblOPRData;").Convert()
         Assert.StartsWith("tblOPRDataFill Error: ", Assert.Single(sample.Boxes.Seen, Function(box) Not box.StartsWith("Enter")))
