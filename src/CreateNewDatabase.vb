@@ -417,10 +417,9 @@ Module CreateNewDatabase
             cb = New OleDbCommandBuilder(daOldAcftType)
 
             strTableName = "Flight Log"
-            ' Night is selected twice, so the indexes after it are shifted: 11 and 12 are both
-            ' Night, 13 is IFR, 14 booCommander, 15 memCrew, 16 Notes, 17 booDeadhead, 18 booSIC
-            ' and 19 txtFlightNumber. The index reads in ConverttblFlightLog depend on this exact
-            ' list.
+            ' Night is selected twice, in Flight's place and in its own, so 11 and 12 are both
+            ' Night and every other column sits at its LogDBinfoOld position. The reads in
+            ' ConverttblFlightLog depend on this exact list.
             mySQL = "SELECT EventID, dteDate, intFrom, intTo, strTail, intType, dteOut, dteOff, dteOn, dteIn, Block, Night, Night, IFR, booCommander, memCrew, Notes, booDeadhead, booSIC, txtFlightNumber, Sim, Training" _
             & " FROM tblFlightLogPPC " _
             & "ORDER BY EventID"
@@ -679,22 +678,22 @@ Module CreateNewDatabase
                 ' and old ID 6 adds rows 3, 4 and 5, so the real row lands on 6. Old rows must
                 ' arrive in ascending ID order, which is why the old query sorts by EventID. A
                 ' repeated or lower ID adds no filler and shifts every later key.
-                If ctr < RowO(0) Then
-                    For tempCtr As Integer = ctr To RowO(0) - 1
-                        objRow(11) = "DELETEMETSE"
+                If ctr < RowO(LogDBinfoOld.EventID) Then
+                    For tempCtr As Integer = ctr To RowO(LogDBinfoOld.EventID) - 1
+                        objRow(LogDBInfo.Crew) = "DELETEMETSE"
                         RowC = dtNew.LoadDataRow(objRow, False)
                         ctr += 1
                     Next
                 End If
-                objRow(1) = RowO(1)
-                objRow(2) = RowO(2)
-                objRow(3) = RowO(3)
-                objRow(5) = RowO(5)
+                objRow(LogDBInfo.FltDate) = RowO(LogDBinfoOld.dteDate)
+                objRow(LogDBInfo.intFrom) = RowO(LogDBinfoOld.intFrom)
+                objRow(LogDBInfo.intTo) = RowO(LogDBinfoOld.intTo)
+                objRow(LogDBInfo.intType) = RowO(LogDBinfoOld.intType)
 
                 'PROBLEM WHICH OTHERS CAUSED...MOVED FOR AIRCRAFT TAILS
 
                 Dim DelAcft As New AcftType
-                DelAcft.id = CInt(objRow(5))
+                DelAcft.id = CInt(objRow(LogDBInfo.intType))
 
                 ' The old log keeps the tail as text, while the new log stores the tail row's key.
                 ' Tails are looked up per aircraft type, so the same tail number under two types
@@ -702,35 +701,35 @@ Module CreateNewDatabase
                 Dim rowView As DataView = _
                     New DataView(dtAcftTails, "AcftTypeID = " & CStr(DelAcft.id), _
                     "TailNum", DataViewRowState.CurrentRows)
-                Dim iFind As Integer = rowView.Find(RowO(4))
+                Dim iFind As Integer = rowView.Find(RowO(LogDBinfoOld.strTail))
                 Dim myAc As New Acft
                 ' A missing tail is written to the database at once and stays in dtAcftTails, and
                 ' the view sees it live, so later flights with the same tail and type reuse it.
                 ' CInt on a null type or CDate on a null date throws and stops the whole
                 ' conversion.
                 If iFind = -1 Then
-                    myAc.TailNum = CStr(RowO(4))
+                    myAc.TailNum = CStr(RowO(LogDBinfoOld.strTail))
                     myAc.AcftTypeID = DelAcft.id
                     myAc.id = -1
-                    myAc = AddUpdateTail(myAc, dtAcftTails, CDate(objRow(1)))
+                    myAc = AddUpdateTail(myAc, dtAcftTails, CDate(objRow(LogDBInfo.FltDate)))
                 Else
-                    myAc.id = CInt(rowView(iFind).Row(0))
+                    myAc.id = CInt(rowView(iFind).Row(dbTailInfo.AcftTailID))
                 End If
 
-                objRow(4) = myAc.id
+                objRow(LogDBInfo.Tail) = myAc.id
 
                 'END PROBLEM
 
-                objRow(6) = RowO(6)
-                objRow(7) = RowO(7)
-                objRow(8) = RowO(8)
-                objRow(9) = RowO(9)
-                objRow(11) = RowO(15)
-                objRow(12) = RowO(16)
-                ' The arguments are commander, SIC and deadhead (old columns 14, 18 and 17), in
-                ' the order of cmdConvert's precedence.
-                objRow(10) = cmdConvert(RowO(14), RowO(18), RowO(17))
-                objRow(13) = RowO(19)
+                objRow(LogDBInfo.dOut) = RowO(LogDBinfoOld.dteOut)
+                objRow(LogDBInfo.dOff) = RowO(LogDBinfoOld.dteOff)
+                objRow(LogDBInfo.dOn) = RowO(LogDBinfoOld.dteOn)
+                objRow(LogDBInfo.dIn) = RowO(LogDBinfoOld.dteIn)
+                objRow(LogDBInfo.Crew) = RowO(LogDBinfoOld.memCrew)
+                objRow(LogDBInfo.Notes) = RowO(LogDBinfoOld.Notes)
+                ' The arguments are commander, SIC and deadhead, in the order of cmdConvert's
+                ' precedence.
+                objRow(LogDBInfo.Commander) = cmdConvert(RowO(LogDBinfoOld.booCommander), RowO(LogDBinfoOld.booSIC), RowO(LogDBinfoOld.booDeadhead))
+                objRow(LogDBInfo.FltNum) = RowO(LogDBinfoOld.txtFlightNumber)
 
                 RowC = dtNew.LoadDataRow(objRow, False)
                 ctr += 1
@@ -738,12 +737,12 @@ Module CreateNewDatabase
                 'PROBLEM WHICH OTHERS CAUSED...MOVED FOR AUX FLIGHT TIME
 
 
-                Dim DelCtr As Integer = MakeInt(RowC(0))
+                Dim DelCtr As Integer = MakeInt(RowC(LogDBInfo.EventID))
                 Dim rowViewAux As DataView = _
                     New DataView(dtAuxTime, "EventID = " & CStr(DelCtr), _
                     "TimeTypeID", DataViewRowState.CurrentRows)
-                ' Night and IFR come from the old flight row itself (columns 12 and 13), not from
-                ' the old aux table. They map to tblFlightTimeType IDs 6 and 7.
+                ' Night and IFR come from the old flight row itself, not from the old aux table.
+                ' They map to tblFlightTimeType IDs 6 and 7.
                 Dim intFind As Integer = rowViewAux.Find(6)
                 Dim att As New AuxTimeType
                 att.id = 6
@@ -752,11 +751,11 @@ Module CreateNewDatabase
                 ' MakeInt rounds to the nearest integer with halves going to even, so only values
                 ' that round to 1 or more are copied. For example, 0.4 is skipped and 2.5 becomes
                 ' 2.
-                If MakeInt(RowO(12)) > 0 Then AddUpdateAux(intFind, DelCtr, att, RowO(12), dtAuxTime)
+                If MakeInt(RowO(LogDBinfoOld.Night)) > 0 Then AddUpdateAux(intFind, DelCtr, att, RowO(LogDBinfoOld.Night), dtAuxTime)
                 intFind = rowViewAux.Find(7)
                 att.id = 7
                 att.Name = "IFR"
-                If MakeInt(RowO(13)) > 0 Then AddUpdateAux(intFind, DelCtr, att, RowO(13), dtAuxTime)
+                If MakeInt(RowO(LogDBinfoOld.IFR)) > 0 Then AddUpdateAux(intFind, DelCtr, att, RowO(LogDBinfoOld.IFR), dtAuxTime)
                 sb.Text = "Converting record " & CStr(cnt) & " of " & CStr(cnt1) & " from Flight Log Table."
                 cnt += 1
 
