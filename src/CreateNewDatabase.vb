@@ -911,60 +911,56 @@ Module CreateNewDatabase
 
                 ' This is the same key-preserving padding as in the flight log. Filler rows must
                 ' satisfy every NOT NULL column, so each gets the made-up Name "DTSE" plus its
-                ' number and carries the marker in LongName (objRow(6)), which the cleanup below
-                ' deletes by.
-                If ctr < RowO(0) Then
-                    For tempctr As Integer = ctr To RowO(0) - 1
-                        objRow(7) = "DELETEMETSE"
-                        objRow(4) = 1
-                        objRow(11) = True
-                        objRow(8) = True
-                        objRow(9) = True
-                        objRow(6) = "DELETEMETSE"
-                        objRow(10) = True
-                        objRow(1) = "DTSE" & CStr(ctr)
-                        objRow(3) = PropType.Jet
-                        objRow(13) = True
-                        objRow(12) = 1
-                        objRow(5) = 1
-                        objRow(2) = 0
+                ' number and carries the marker in LongName, which the cleanup below deletes by.
+                If ctr < RowO(AcftdbInfoOld.AcftTypeID) Then
+                    For tempctr As Integer = ctr To RowO(AcftdbInfoOld.AcftTypeID) - 1
+                        objRow(AcftdbInfo.AcftMaker) = "DELETEMETSE"
+                        objRow(AcftdbInfo.EngineNum) = 1
+                        objRow(AcftdbInfo.Fighter) = True
+                        objRow(AcftdbInfo.Heavy) = True
+                        objRow(AcftdbInfo.HiPerf) = True
+                        objRow(AcftdbInfo.LongName) = "DELETEMETSE"
+                        objRow(AcftdbInfo.Military) = True
+                        objRow(AcftdbInfo.Name) = "DTSE" & CStr(ctr)
+                        objRow(AcftdbInfo.Propulsion) = PropType.Jet
+                        objRow(AcftdbInfo.Retractable) = True
+                        objRow(AcftdbInfo.SeatPref) = 1
+                        objRow(AcftdbInfo.SeatConfig) = 1
+                        objRow(AcftdbInfo.Wing) = AcftType.WingType.Fixed
                         RowC = dtNew.LoadDataRow(objRow, False)
                         ctr += 1
                     Next
                 End If
 
-                ' The old column layout is 1 name, 2 heavy, 3 multi-engine, 4 turbine, 5 high
-                ' performance, 6 turboprop, 7 retractable, 8 military, 9 fighter, 10 long name, 11
-                ' maker and 12 seat config.
-                objRow(7) = RowO(11)
+                objRow(AcftdbInfo.AcftMaker) = RowO(AcftdbInfoOld.txtActMaker)
                 ' Only multi-engine types prompt for an engine count. The reply passes through
                 ' MakeInt, so a blank or cancelled box gives 0 and a non-number gives 2.
-                If RowO(3) Then
-                    InptBox = InputBox("How many engines does " & RowO(1) & " have?", _
+                If RowO(AcftdbInfoOld.booMultiEngine) Then
+                    InptBox = InputBox("How many engines does " & RowO(AcftdbInfoOld.AcftTypeName) & " have?", _
                                        "Enter Number of Engines", "2")
-                    objRow(4) = MakeInt(InptBox)
+                    objRow(AcftdbInfo.EngineNum) = MakeInt(InptBox)
                 Else
-                    objRow(4) = 1
+                    objRow(AcftdbInfo.EngineNum) = 1
                 End If
-                objRow(11) = RowO(9)
-                objRow(8) = RowO(2)
-                objRow(9) = RowO(5)
-                objRow(6) = RowO(10)
-                objRow(10) = RowO(8)
-                objRow(1) = RowO(1)
-                objRow(3) = PropType.Reciprocating
-                If RowO(4) Then
-                    objRow(3) = PropType.Jet
+                objRow(AcftdbInfo.Fighter) = RowO(AcftdbInfoOld.booFighter)
+                objRow(AcftdbInfo.Heavy) = RowO(AcftdbInfoOld.booHeavy)
+                objRow(AcftdbInfo.HiPerf) = RowO(AcftdbInfoOld.booHighPerformance)
+                objRow(AcftdbInfo.LongName) = RowO(AcftdbInfoOld.txtLongAcftName)
+                objRow(AcftdbInfo.Military) = RowO(AcftdbInfoOld.booMilitary)
+                objRow(AcftdbInfo.Name) = RowO(AcftdbInfoOld.AcftTypeName)
+                objRow(AcftdbInfo.Propulsion) = PropType.Reciprocating
+                If RowO(AcftdbInfoOld.booTurbine) Then
+                    objRow(AcftdbInfo.Propulsion) = PropType.Jet
                 End If
                 ' Turboprop is checked after turbine, so a type flagged as both ends up as
                 ' Turboprop.
-                If RowO(6) Then
-                    objRow(3) = PropType.Turboprop
+                If RowO(AcftdbInfoOld.booTurboProp) Then
+                    objRow(AcftdbInfo.Propulsion) = PropType.Turboprop
                 End If
-                objRow(13) = RowO(7)
+                objRow(AcftdbInfo.Retractable) = RowO(AcftdbInfoOld.booRetractable)
 
                 ' Old seat config codes are remapped as 0 → 1, 1 → 2, 2 → 0 and anything else → 1.
-                CountThis = MakeInt(RowO(12))
+                CountThis = MakeInt(RowO(AcftdbInfoOld.intSeatConfig))
 
                 Select Case CountThis
 
@@ -985,11 +981,11 @@ Module CreateNewDatabase
                         CountThis = 1
 
                 End Select
-                objRow(5) = CountThis
+                objRow(AcftdbInfo.SeatConfig) = CountThis
 
 
-                ' Wing is always written as 0.
-                objRow(2) = 0
+                ' Wing is always written as Fixed.
+                objRow(AcftdbInfo.Wing) = AcftType.WingType.Fixed
                 RowC = dtNew.LoadDataRow(objRow, False)
                 ctr += 1
 
