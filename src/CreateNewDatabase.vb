@@ -1060,87 +1060,87 @@ Module CreateNewDatabase
 
                     ' MakeBoolean turns "1" into True and "0" or a blank into False. Positions
                     ' past the end of CheckArray give an empty string and so False.
-                    If MakeBoolean(Mid(RowO(23), tempCtr, 1)) Then boo = True Else boo = False
+                    If MakeBoolean(Mid(RowO(AnnTotDBinfo.CheckArray), tempCtr, 1)) Then boo = True Else boo = False
 
                     'PROBLEM
-                    objRow(4) = boo
+                    objRow(InitTimesDBInfo.AddForTotal) = boo
 
                     Select Case tempCtr
                         Case 3
-                            objRow(2) = NewAuxTime.Night
-                            objRow(5) = MakeInt(RowO(6))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.Night
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.Night))
 
                         Case 4
-                            objRow(2) = NewAuxTime.IFR
-                            objRow(5) = MakeInt(RowO(7))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.IFR
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.IFR))
 
                         Case 5
-                            objRow(2) = NewAuxTime.XCountry
-                            objRow(5) = MakeInt(RowO(8))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.XCountry
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.Xcountry))
 
                         Case 6
-                            objRow(2) = NewAuxTime.Solo
-                            objRow(5) = MakeInt(RowO(9))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.Solo
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.Solo))
 
                         Case 7
-                            objRow(2) = NewAuxTime.DualR
-                            objRow(5) = MakeInt(RowO(10))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.DualR
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.DualR))
 
                         Case 8
-                            objRow(2) = NewAuxTime.SimIFR
-                            objRow(5) = MakeInt(RowO(11))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.SimIFR
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.SimIFR))
 
                         Case 9
-                            objRow(2) = NewAuxTime.Formation
-                            objRow(5) = MakeInt(RowO(12))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.Formation
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.Formation))
 
                         Case 10
-                            objRow(2) = NewAuxTime.Simulator
-                            objRow(5) = MakeInt(RowO(13))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.Simulator
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.Sim))
 
                         Case 11
-                            objRow(2) = NewAuxTime.Cust01
-                            objRow(5) = MakeInt(RowO(14))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.Cust01
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.Cust01))
 
                         Case 12
-                            objRow(2) = NewAuxTime.Cust02
-                            objRow(5) = MakeInt(RowO(15))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.Cust02
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.Cust02))
 
                         Case 13
-                            objRow(2) = NewAuxTime.Primary
-                            objRow(5) = MakeInt(RowO(16))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.Primary
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.Primary))
 
                         Case 14
-                            objRow(2) = NewAuxTime.Secondary
-                            objRow(5) = MakeInt(RowO(17))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.Secondary
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.Sec))
 
                         Case 15
-                            objRow(2) = NewAuxTime.Instructor
-                            objRow(5) = MakeInt(RowO(18))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.Instructor
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.Instruct))
 
                         Case 16
-                            objRow(2) = NewAuxTime.Evaluator
-                            objRow(5) = MakeInt(RowO(19))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.Evaluator
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.Evaluator))
 
                         Case 17
-                            objRow(2) = NewAuxTime.Other
-                            objRow(5) = MakeInt(RowO(20))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.Other
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.Other))
 
                         Case 18
-                            objRow(2) = NewAuxTime.Pax
-                            objRow(5) = MakeInt(RowO(21))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.Pax
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.pax))
 
                         Case 19
-                            objRow(2) = NewAuxTime.Cargo
-                            objRow(5) = MakeInt(RowO(22))
+                            objRow(InitTimesDBInfo.TimeType) = NewAuxTime.Cargo
+                            objRow(InitTimesDBInfo.TimeValue) = MakeInt(RowO(AnnTotDBinfo.Cargo))
 
                     End Select
 
-                    objRow(0) = RowO(3)
+                    objRow(InitTimesDBInfo.ID) = RowO(AnnTotDBinfo.AcftID)
 
-                    ' A column 1 value of 1, 2 or 0 selects PIC, SIC or None. Any other value
+                    ' A Command value of 1, 2 or 0 selects PIC, SIC or None. Any other value
                     ' keeps the command type from the previous pass.
-                    Select Case RowO(1)
+                    Select Case RowO(AnnTotDBinfo.Command)
                         Case 1
                             InitCT = CmdType.PIC
                         Case 2
@@ -1149,15 +1149,15 @@ Module CreateNewDatabase
                             InitCT = CmdType.None
 
                     End Select
-                    objRow(1) = RowO(3)
-                    objRow(3) = InitCT
+                    objRow(InitTimesDBInfo.AcftType) = RowO(AnnTotDBinfo.AcftID)
+                    objRow(InitTimesDBInfo.CommandType) = InitCT
                     ' delctr is never assigned, so objRow(0) is Nothing and the key comes from the
                     ' table's autoincrement. The RowO(3) assignment above is overwritten here.
                     Dim delctr As DBNull
                     objRow(0) = delctr
                     ' One row is written per time category with a positive value, so a zero or
                     ' blank total produces no row.
-                    If MakeInt(objRow(5)) > 0 Then
+                    If MakeInt(objRow(InitTimesDBInfo.TimeValue)) > 0 Then
                         RowC = dtNew.LoadDataRow(objRow, False)
                     End If
                 Next
