@@ -1657,16 +1657,16 @@ Module CreateNewDatabase
 
         ' A Nothing key lets the table's autoincrement assign one, while an existing id makes
         ' LoadDataRow update that row.
-        If ac.id = -1 Then objRow(0) = NullValue Else objRow(0) = ac.id
-        objRow(1) = ac.AcftTypeID
-        objRow(2) = ac.TailNum
-        objRow(3) = ac.NoseNum
+        If ac.id = -1 Then objRow(dbTailInfo.AcftTailID) = NullValue Else objRow(dbTailInfo.AcftTailID) = ac.id
+        objRow(dbTailInfo.AcftTypeID) = ac.AcftTypeID
+        objRow(dbTailInfo.TailNum) = ac.TailNum
+        objRow(dbTailInfo.NoseNum) = ac.NoseNum
         ' An unset Date equals Nothing (1 January 0001), so a new tail takes the flight date as
         ' last flown and the current UTC time as DateMade.
         If ac.DateLastFlown = Nothing Then ac.DateLastFlown = dlf
-        objRow(4) = ac.DateLastFlown
+        objRow(dbTailInfo.DateLastFlown) = ac.DateLastFlown
         If ac.YearMade = Nothing Then ac.YearMade = Date.UtcNow
-        objRow(5) = ac.YearMade
+        objRow(dbTailInfo.DateMade) = ac.YearMade
 
         Try
             dtAcftTails.BeginLoadData()
@@ -1687,7 +1687,7 @@ Module CreateNewDatabase
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Add/Edit AcftTail Error")
         End Try
 
-        ac.id = RowC(0)
+        ac.id = RowC(dbTailInfo.AcftTailID)
 
 
         Return ac
