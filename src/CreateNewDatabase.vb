@@ -743,17 +743,17 @@ Module CreateNewDatabase
                     "TimeTypeID", DataViewRowState.CurrentRows)
                 ' Night and IFR come from the old flight row itself, not from the old aux table.
                 ' They map to tblFlightTimeType IDs 6 and 7.
-                Dim intFind As Integer = rowViewAux.Find(6)
+                Dim intFind As Integer = rowViewAux.Find(NewAuxTime.Night)
                 Dim att As New AuxTimeType
-                att.id = 6
+                att.id = NewAuxTime.Night
                 att.Concurrent = True
                 att.Name = "Night"
                 ' MakeInt rounds to the nearest integer with halves going to even, so only values
                 ' that round to 1 or more are copied. For example, 0.4 is skipped and 2.5 becomes
                 ' 2.
                 If MakeInt(RowO(LogDBinfoOld.Night)) > 0 Then AddUpdateAux(intFind, DelCtr, att, RowO(LogDBinfoOld.Night), dtAuxTime)
-                intFind = rowViewAux.Find(7)
-                att.id = 7
+                intFind = rowViewAux.Find(NewAuxTime.IFR)
+                att.id = NewAuxTime.IFR
                 att.Name = "IFR"
                 If MakeInt(RowO(LogDBinfoOld.IFR)) > 0 Then AddUpdateAux(intFind, DelCtr, att, RowO(LogDBinfoOld.IFR), dtAuxTime)
                 sb.Text = "Converting record " & CStr(cnt) & " of " & CStr(cnt1) & " from Flight Log Table."
@@ -771,78 +771,78 @@ Module CreateNewDatabase
                     ' and 15 get names only when copyCustomTimeType adds them. The Row indexes
                     ' follow the column list in SetupOldAdapters, from 2 = dblXCountry to 14 =
                     ' dblCustom02.
-                    att.id = 9 '"X-Countrytime", dblXCountry
+                    att.id = NewAuxTime.XCountry ' dblXCountry
 
                     If MakeInt(rowView2(ctr1).Row(2)) > 0 Then _
                         AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(2), dtAuxTime)
 
-                    att.id = 10 '"Solo", dblSolo
+                    att.id = NewAuxTime.Solo ' dblSolo
 
                     If MakeInt(rowView2(ctr1).Row(3)) > 0 Then _
                         AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(3), dtAuxTime)
 
 
-                    att.id = 12 '"Formation", dblFormation
+                    att.id = NewAuxTime.Formation ' dblFormation
 
                     If MakeInt(rowView2(ctr1).Row(4)) > 0 Then _
                         AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(4), dtAuxTime)
 
 
-                    att.id = 4 '"Evaluator", dblEvaluatorTime
+                    att.id = NewAuxTime.Evaluator ' dblEvaluatorTime
 
                     If MakeInt(rowView2(ctr1).Row(5)) > 0 Then _
                         AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(5), dtAuxTime)
 
 
-                    att.id = 3 '"Instructor", dblIPTime
+                    att.id = NewAuxTime.Instructor ' dblIPTime
 
                     If MakeInt(rowView2(ctr1).Row(6)) > 0 Then _
                         AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(6), dtAuxTime)
 
 
-                    att.id = 1 '"Primary", dblPrimaryTime
+                    att.id = NewAuxTime.Primary ' dblPrimaryTime
 
                     If MakeInt(rowView2(ctr1).Row(7)) > 0 Then _
                         AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(7), dtAuxTime)
 
 
-                    att.id = 2 '"Secondary", dblSecondaryTime
+                    att.id = NewAuxTime.Secondary ' dblSecondaryTime
 
                     If MakeInt(rowView2(ctr1).Row(8)) > 0 Then _
                         AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(8), dtAuxTime)
 
 
-                    att.id = 11 '"Sim IFR",dblSimIFR
+                    att.id = NewAuxTime.SimIFR ' dblSimIFR
 
                     If MakeInt(rowView2(ctr1).Row(9)) > 0 Then _
                     AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(9), dtAuxTime)
 
 
-                    att.id = 8 '"DualRecvd", dblDualREceived
+                    att.id = NewAuxTime.DualR ' dblDualReceived
 
                     If MakeInt(rowView2(ctr1).Row(10)) > 0 Then _
                         AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(10), dtAuxTime)
 
 
-                    att.id = 13 '"Simulator", dblSimulator
+                    att.id = NewAuxTime.Simulator ' dblSimular
 
                     If MakeInt(rowView2(ctr1).Row(11)) > 0 Then _
                         AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(11), dtAuxTime)
 
 
-                    att.id = 5 '"Other", dblOther
+                    att.id = NewAuxTime.Other ' dblOtherTime
 
                     If MakeInt(rowView2(ctr1).Row(12)) > 0 Then _
                         AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(12), dtAuxTime)
 
 
-                    att.id = 14 '"Custom 01", dblCustom01
+                    att.id = NewAuxTime.Cust01 ' dblCustom01
 
                     If MakeInt(rowView2(ctr1).Row(13)) > 0 Then _
                         AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(13), dtAuxTime)
 
 
-                    att.id = 15 '"Custom 02", dblCustom02
+                    att.id = NewAuxTime.Cust02 ' dblCustom02
 
                     If MakeInt(rowView2(ctr1).Row(14)) > 0 Then _
                         AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(14), dtAuxTime)
@@ -1613,14 +1613,14 @@ Module CreateNewDatabase
             ' This adds time types 14 and 15, named from the seventh and eighth rows of dtOld,
             ' with SortOrder equal to the ID and Concurrent True (-1). These are the IDs used for
             ' the old custom columns. A dtOld with fewer than eight rows throws and returns False.
-            objRow(0) = 14
+            objRow(0) = NewAuxTime.Cust01
             objRow(1) = dtOld.Rows(6)(1)
             objRow(2) = 14
             objRow(3) = -1
 
             RowC = dtNew.LoadDataRow(objRow, False)
 
-            objRow(0) = 15
+            objRow(0) = NewAuxTime.Cust02
             objRow(1) = dtOld.Rows(7)(1)
             objRow(2) = 15
             objRow(3) = -1
