@@ -32,12 +32,11 @@ Module CreateNewDatabase
     Public daOldOPR As New OleDbDataAdapter
     Public daOldInitialTimes As New OleDbDataAdapter
 
-    Function MakeNewDB(ByVal sDatabasePath) As Boolean
+    Function MakeNewDB(ByVal sDatabasePath As String) As Boolean
         Dim Cat As ADOX.Catalog = New ADOX.Catalog
         Dim Cmd As ADODB.Command
         Dim Cnx As ADODB.Connection
         Dim strCmd As String
-        Dim strRangeVal As String
         Dim strTableName As String
 
         ' sDatabasePath is a folder prefix, and the file name is appended as is, so it must end
@@ -54,7 +53,7 @@ Module CreateNewDatabase
                 IO.File.Delete(sDatabasePath)
             End If
 
-            Dim strDirectoryName As String = IO.Path.GetDirectoryName(CStr(sDatabasePath))
+            Dim strDirectoryName As String = IO.Path.GetDirectoryName(sDatabasePath)
 
             Dim di As New IO.DirectoryInfo(strDirectoryName)
             If Not di.Exists Then di.Create()
@@ -80,8 +79,7 @@ Module CreateNewDatabase
         Cnx = New ADODB.Connection
 
         Try
-            strRangeVal = """Microsoft.Jet.OLEDB.4.0"";Data Source=" & Chr(34) & sDatabasePath & Chr(34)
-            Cnx.Open("Provider=" & strRangeVal)
+            Cnx.Open("Provider=""Microsoft.Jet.OLEDB.4.0"";Data Source=" & Chr(34) & sDatabasePath & Chr(34))
 
             Cmd.ActiveConnection = Cnx
 
@@ -389,7 +387,7 @@ Module CreateNewDatabase
             cb = New OleDbCommandBuilder(daInitialTimes)
 
         Catch ex As OleDbException
-            MsgBox(ex.Message, MsgBoxStyle.Critical, CStr(strTableName + " DataAdapter Config Error"))
+            MsgBox(ex.Message, MsgBoxStyle.Critical, strTableName + " DataAdapter Config Error")
 
 
         End Try
@@ -483,7 +481,7 @@ Module CreateNewDatabase
             cb = New OleDbCommandBuilder(daOldAnnualTotals)
 
         Catch ex As OleDbException
-            MsgBox(ex.Message, MsgBoxStyle.Critical, CStr(strTableName + " DataAdapter Config Error"))
+            MsgBox(ex.Message, MsgBoxStyle.Critical, strTableName + " DataAdapter Config Error")
 
         End Try
     End Sub
@@ -560,7 +558,7 @@ Module CreateNewDatabase
             intRetVal = da.Fill(dt)
 
         Catch ex As OleDbException
-            MsgBox(ex.Message, MsgBoxStyle.Critical, CStr(dt.TableName + "Fill Error"))
+            MsgBox(ex.Message, MsgBoxStyle.Critical, dt.TableName + "Fill Error")
         End Try
     End Sub
 
@@ -614,7 +612,7 @@ Module CreateNewDatabase
 
         Catch ex As OleDbException
 
-            MsgBox(ex.Message, MsgBoxStyle.Critical, CStr(dt.TableName + "Fill Error"))
+            MsgBox(ex.Message, MsgBoxStyle.Critical, dt.TableName + "Fill Error")
 
         End Try
 
@@ -633,14 +631,11 @@ Module CreateNewDatabase
         ElseIf Trim(varVariant) = "" Then
             Return 0
         End If
-        ' The first conversion only detects failure, and the Return converts again.
         Try
-            Dim mvarTemp As Integer
-            mvarTemp = CType(varVariant, Integer)
+            Return CType(varVariant, Integer)
         Catch ex As Exception
             Return 2
         End Try
-        Return CType(varVariant, Integer)
     End Function
 
 
@@ -1056,14 +1051,10 @@ Module CreateNewDatabase
                 For tempCtr As Int16 = 3 To 19
 
 
-                    Dim boo As Boolean
-
                     ' MakeBoolean turns "1" into True and "0" or a blank into False. Positions
                     ' past the end of CheckArray give an empty string and so False.
-                    If MakeBoolean(Mid(RowO(AnnTotDBinfo.CheckArray), tempCtr, 1)) Then boo = True Else boo = False
-
                     'PROBLEM
-                    objRow(InitTimesDBInfo.AddForTotal) = boo
+                    objRow(InitTimesDBInfo.AddForTotal) = MakeBoolean(Mid(RowO(AnnTotDBinfo.CheckArray), tempCtr, 1))
 
                     Select Case tempCtr
                         Case 3
@@ -1136,8 +1127,6 @@ Module CreateNewDatabase
 
                     End Select
 
-                    objRow(InitTimesDBInfo.ID) = RowO(AnnTotDBinfo.AcftID)
-
                     ' A Command value of 1, 2 or 0 selects PIC, SIC or None. Any other value
                     ' keeps the command type from the previous pass.
                     Select Case RowO(AnnTotDBinfo.Command)
@@ -1151,10 +1140,8 @@ Module CreateNewDatabase
                     End Select
                     objRow(InitTimesDBInfo.AcftType) = RowO(AnnTotDBinfo.AcftID)
                     objRow(InitTimesDBInfo.CommandType) = InitCT
-                    ' delctr is never assigned, so objRow(0) is Nothing and the key comes from the
-                    ' table's autoincrement. The RowO(3) assignment above is overwritten here.
-                    Dim delctr As DBNull
-                    objRow(0) = delctr
+                    ' The key is left Nothing, so it comes from the table's autoincrement.
+                    objRow(InitTimesDBInfo.ID) = Nothing
                     ' One row is written per time category with a positive value, so a zero or
                     ' blank total produces no row.
                     If MakeInt(objRow(InitTimesDBInfo.TimeValue)) > 0 Then
@@ -1365,7 +1352,6 @@ Module CreateNewDatabase
         Try
 
             For Each RowO As DataRow In dtOld.Rows
-                Dim cntry As Integer = 1
                 objRow(0) = RowO(0)
                 objRow(1) = RowO(1)
                 objRow(2) = RowO(2)
@@ -1653,11 +1639,10 @@ Module CreateNewDatabase
 
         Dim RowC As DataRow
         Dim objRow(5) As Object
-        Dim NullValue As DBNull
 
         ' A Nothing key lets the table's autoincrement assign one, while an existing id makes
         ' LoadDataRow update that row.
-        If ac.id = -1 Then objRow(dbTailInfo.AcftTailID) = NullValue Else objRow(dbTailInfo.AcftTailID) = ac.id
+        If ac.id = -1 Then objRow(dbTailInfo.AcftTailID) = Nothing Else objRow(dbTailInfo.AcftTailID) = ac.id
         objRow(dbTailInfo.AcftTypeID) = ac.AcftTypeID
         objRow(dbTailInfo.TailNum) = ac.TailNum
         objRow(dbTailInfo.NoseNum) = ac.NoseNum
@@ -1720,14 +1705,13 @@ Module CreateNewDatabase
     Public Function AddUpdateAux(ByVal auxID As Integer, ByVal EventID As Integer, ByVal att As AuxTimeType, ByVal intMinutes As Integer, ByVal dtAuxTime As DataTable) As Integer
 
         Dim RowC As DataRow
-        Dim NullValue As DBNull
 
         Try
             Dim objRow(3) As Object
             ' A new row with less than one minute is skipped and -1 is returned, while an existing
             ' row is written whatever its value.
             If auxID = -1 Then
-                objRow(0) = NullValue
+                objRow(0) = Nothing
                 If intMinutes < 1 Then Return -1
             Else
                 objRow(0) = auxID
