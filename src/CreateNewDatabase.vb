@@ -687,14 +687,14 @@ Module CreateNewDatabase
 
                 'PROBLEM WHICH OTHERS CAUSED...MOVED FOR AIRCRAFT TAILS
 
-                Dim DelAcft As New AcftType
-                DelAcft.id = CInt(objRow(LogDBInfo.intType))
+                Dim FlightAcftType As New AcftType
+                FlightAcftType.id = CInt(objRow(LogDBInfo.intType))
 
                 ' The old log keeps the tail as text, while the new log stores the tail row's key.
                 ' Tails are looked up per aircraft type, so the same tail number under two types
                 ' becomes two tail rows.
                 Dim rowView As DataView = _
-                    New DataView(dtAcftTails, "AcftTypeID = " & CStr(DelAcft.id), _
+                    New DataView(dtAcftTails, "AcftTypeID = " & CStr(FlightAcftType.id), _
                     "TailNum", DataViewRowState.CurrentRows)
                 Dim iFind As Integer = rowView.Find(RowO(LogDBinfoOld.strTail))
                 Dim myAc As New Acft
@@ -704,7 +704,7 @@ Module CreateNewDatabase
                 ' conversion.
                 If iFind = -1 Then
                     myAc.TailNum = CStr(RowO(LogDBinfoOld.strTail))
-                    myAc.AcftTypeID = DelAcft.id
+                    myAc.AcftTypeID = FlightAcftType.id
                     myAc.id = -1
                     myAc = AddUpdateTail(myAc, dtAcftTails, CDate(objRow(LogDBInfo.FltDate)))
                 Else
@@ -732,9 +732,9 @@ Module CreateNewDatabase
                 'PROBLEM WHICH OTHERS CAUSED...MOVED FOR AUX FLIGHT TIME
 
 
-                Dim DelCtr As Integer = MakeInt(RowC(LogDBInfo.EventID))
+                Dim NewEventID As Integer = MakeInt(RowC(LogDBInfo.EventID))
                 Dim rowViewAux As DataView = _
-                    New DataView(dtAuxTime, "EventID = " & CStr(DelCtr), _
+                    New DataView(dtAuxTime, "EventID = " & CStr(NewEventID), _
                     "TimeTypeID", DataViewRowState.CurrentRows)
                 ' Night and IFR come from the old flight row itself, not from the old aux table.
                 ' They map to tblFlightTimeType IDs 6 and 7.
@@ -746,16 +746,16 @@ Module CreateNewDatabase
                 ' MakeInt rounds to the nearest integer with halves going to even, so only values
                 ' that round to 1 or more are copied. For example, 0.4 is skipped and 2.5 becomes
                 ' 2.
-                If MakeInt(RowO(LogDBinfoOld.Night)) > 0 Then AddUpdateAux(intFind, DelCtr, att, RowO(LogDBinfoOld.Night), dtAuxTime)
+                If MakeInt(RowO(LogDBinfoOld.Night)) > 0 Then AddUpdateAux(intFind, NewEventID, att, RowO(LogDBinfoOld.Night), dtAuxTime)
                 intFind = rowViewAux.Find(NewAuxTime.IFR)
                 att.id = NewAuxTime.IFR
                 att.Name = "IFR"
-                If MakeInt(RowO(LogDBinfoOld.IFR)) > 0 Then AddUpdateAux(intFind, DelCtr, att, RowO(LogDBinfoOld.IFR), dtAuxTime)
+                If MakeInt(RowO(LogDBinfoOld.IFR)) > 0 Then AddUpdateAux(intFind, NewEventID, att, RowO(LogDBinfoOld.IFR), dtAuxTime)
                 sb.Text = "Converting record " & CStr(cnt) & " of " & CStr(cnt1) & " from Flight Log Table."
                 cnt += 1
 
                 Dim rowView2 As DataView = New DataView(dtOldAuxTime, _
-                    "EventID = " & CStr(DelCtr), "AuxFlightTimeID", DataViewRowState.CurrentRows)
+                    "EventID = " & CStr(NewEventID), "AuxFlightTimeID", DataViewRowState.CurrentRows)
 
                 For ctr1 As Integer = rowView2.Count - 1 To 0 Step -1
 
@@ -769,78 +769,78 @@ Module CreateNewDatabase
                     att.id = NewAuxTime.XCountry ' dblXCountry
 
                     If MakeInt(rowView2(ctr1).Row(2)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(2), dtAuxTime)
+                        AddUpdateAux(intFind, NewEventID, att, rowView2(ctr1).Row(2), dtAuxTime)
 
                     att.id = NewAuxTime.Solo ' dblSolo
 
                     If MakeInt(rowView2(ctr1).Row(3)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(3), dtAuxTime)
+                        AddUpdateAux(intFind, NewEventID, att, rowView2(ctr1).Row(3), dtAuxTime)
 
 
                     att.id = NewAuxTime.Formation ' dblFormation
 
                     If MakeInt(rowView2(ctr1).Row(4)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(4), dtAuxTime)
+                        AddUpdateAux(intFind, NewEventID, att, rowView2(ctr1).Row(4), dtAuxTime)
 
 
                     att.id = NewAuxTime.Evaluator ' dblEvaluatorTime
 
                     If MakeInt(rowView2(ctr1).Row(5)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(5), dtAuxTime)
+                        AddUpdateAux(intFind, NewEventID, att, rowView2(ctr1).Row(5), dtAuxTime)
 
 
                     att.id = NewAuxTime.Instructor ' dblIPTime
 
                     If MakeInt(rowView2(ctr1).Row(6)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(6), dtAuxTime)
+                        AddUpdateAux(intFind, NewEventID, att, rowView2(ctr1).Row(6), dtAuxTime)
 
 
                     att.id = NewAuxTime.Primary ' dblPrimaryTime
 
                     If MakeInt(rowView2(ctr1).Row(7)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(7), dtAuxTime)
+                        AddUpdateAux(intFind, NewEventID, att, rowView2(ctr1).Row(7), dtAuxTime)
 
 
                     att.id = NewAuxTime.Secondary ' dblSecondaryTime
 
                     If MakeInt(rowView2(ctr1).Row(8)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(8), dtAuxTime)
+                        AddUpdateAux(intFind, NewEventID, att, rowView2(ctr1).Row(8), dtAuxTime)
 
 
                     att.id = NewAuxTime.SimIFR ' dblSimIFR
 
                     If MakeInt(rowView2(ctr1).Row(9)) > 0 Then _
-                    AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(9), dtAuxTime)
+                    AddUpdateAux(intFind, NewEventID, att, rowView2(ctr1).Row(9), dtAuxTime)
 
 
                     att.id = NewAuxTime.DualR ' dblDualReceived
 
                     If MakeInt(rowView2(ctr1).Row(10)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(10), dtAuxTime)
+                        AddUpdateAux(intFind, NewEventID, att, rowView2(ctr1).Row(10), dtAuxTime)
 
 
                     att.id = NewAuxTime.Simulator ' dblSimular
 
                     If MakeInt(rowView2(ctr1).Row(11)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(11), dtAuxTime)
+                        AddUpdateAux(intFind, NewEventID, att, rowView2(ctr1).Row(11), dtAuxTime)
 
 
                     att.id = NewAuxTime.Other ' dblOtherTime
 
                     If MakeInt(rowView2(ctr1).Row(12)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(12), dtAuxTime)
+                        AddUpdateAux(intFind, NewEventID, att, rowView2(ctr1).Row(12), dtAuxTime)
 
 
                     att.id = NewAuxTime.Cust01 ' dblCustom01
 
                     If MakeInt(rowView2(ctr1).Row(13)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(13), dtAuxTime)
+                        AddUpdateAux(intFind, NewEventID, att, rowView2(ctr1).Row(13), dtAuxTime)
 
 
                     att.id = NewAuxTime.Cust02 ' dblCustom02
 
                     If MakeInt(rowView2(ctr1).Row(14)) > 0 Then _
-                        AddUpdateAux(intFind, DelCtr, att, rowView2(ctr1).Row(14), dtAuxTime)
+                        AddUpdateAux(intFind, NewEventID, att, rowView2(ctr1).Row(14), dtAuxTime)
 
                 Next
 
@@ -891,7 +891,7 @@ Module CreateNewDatabase
     Public Function ConverttblAcftType(ByVal dtOld As DataTable, ByVal dtNew As DataTable) As Boolean
 
         Dim InptBox As String
-        Dim CountThis As Integer
+        Dim intSeatConfig As Integer
         Dim objRow(13) As Object
         Dim RowC As DataRow
 
@@ -955,28 +955,28 @@ Module CreateNewDatabase
                 objRow(AcftdbInfo.Retractable) = RowO(AcftdbInfoOld.booRetractable)
 
                 ' Old seat config codes are remapped as 0 → 1, 1 → 2, 2 → 0 and anything else → 1.
-                CountThis = MakeInt(RowO(AcftdbInfoOld.intSeatConfig))
+                intSeatConfig = MakeInt(RowO(AcftdbInfoOld.intSeatConfig))
 
-                Select Case CountThis
+                Select Case intSeatConfig
 
                     Case 0
 
-                        CountThis = 1
+                        intSeatConfig = 1
 
                     Case 1
 
-                        CountThis = 2
+                        intSeatConfig = 2
 
                     Case 2
 
-                        CountThis = 0
+                        intSeatConfig = 0
 
                     Case Else
 
-                        CountThis = 1
+                        intSeatConfig = 1
 
                 End Select
-                objRow(AcftdbInfo.SeatConfig) = CountThis
+                objRow(AcftdbInfo.SeatConfig) = intSeatConfig
 
 
                 ' Wing is always written as Fixed.
@@ -1171,7 +1171,7 @@ Module CreateNewDatabase
 
     Public Function ConvertEvents(ByVal dtOld As DataTable, ByVal dtNew As DataTable) As Boolean
 
-        Dim boolPrimary As Int16 = 1
+        Dim intOldSeat As Int16 = 1
         Dim RowC As DataRow
         Dim objRow(5) As Object
 
@@ -1190,11 +1190,11 @@ Module CreateNewDatabase
                 objRow(3) = RowO(3)
                 objRow(4) = RowO(4)
                 Dim newSeat As Int16 = 1
-                boolPrimary = MakeInt(RowO(5))
+                intOldSeat = MakeInt(RowO(5))
 
                 ' Seat codes use the same remap as aircraft seat config (0 → 1, 1 → 2, 2 → 0), but
                 ' unknown codes become 2 here instead of 1.
-                Select Case boolPrimary
+                Select Case intOldSeat
                     Case 0
                         newSeat = 1
                     Case 1
