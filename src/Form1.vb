@@ -17,7 +17,7 @@ Public Class Form1
         Select Case e.Button.Text
             ' This matches on the button caption, so changing the "Start" text means the
             ' conversion never runs.
-            Case "Start" : ConvertDB(Me.Text.Trim)
+            Case "Start" : ConvertDB(txtPath.Text.Trim)
         End Select
     End Sub
     Public Sub ConvertDB(ByVal strPath As String)
@@ -26,7 +26,6 @@ Public Class Form1
         If Not IO.File.Exists(txtPath.Text.Trim) Then
             MsgBox("Unable to find database, please try again.", MsgBoxStyle.Critical, "File Not Found")
             Exit Sub
-        Else
         End If
         Dim strFolder As String = IO.Path.GetDirectoryName(txtPath.Text.Trim) & IO.Path.DirectorySeparatorChar
 
@@ -47,69 +46,69 @@ Public Class Form1
         CreateNewDatabase.SetupNewAdapters(strFolder & "PFL2.0.mdb")
         StatusBar1.Text = "Converting Flight Log Table"
         StatusBar1.Refresh()
-        Dim OldTablePpc As Integer
-        Dim NewTable As Integer
-        CreateNewDatabase.FillNewTable(dt, NewTable, "tblFlightLog")
-        CreateNewDatabase.FillOldTable(odt, OldTablePpc, "tblFlightLogPPC")
+        Dim OldRowCount As Integer
+        Dim NewRowCount As Integer
+        CreateNewDatabase.FillNewTable(dt, NewRowCount, "tblFlightLog")
+        CreateNewDatabase.FillOldTable(odt, OldRowCount, "tblFlightLogPPC")
         CreateNewDatabase.ConverttblFlightLog(odt, dt, StatusBar1)
         StatusBar1.Text = "Converting Aircraft Table"
         StatusBar1.Refresh()
         ' Each step gets new, empty tables so nothing from the previous table carries over.
         dt = New DataTable
         odt = New DataTable
-        CreateNewDatabase.FillNewTable(dt, NewTable, "tblAcftType")
-        CreateNewDatabase.FillOldTable(odt, OldTablePpc, "tblAcftType")
+        CreateNewDatabase.FillNewTable(dt, NewRowCount, "tblAcftType")
+        CreateNewDatabase.FillOldTable(odt, OldRowCount, "tblAcftType")
         CreateNewDatabase.ConverttblAcftType(odt, dt)
         StatusBar1.Text = "Converting Initial Times Table"
         StatusBar1.Refresh()
         dt = New DataTable
         odt = New DataTable
-        CreateNewDatabase.FillNewTable(dt, NewTable, "tblInitialTimes")
+        CreateNewDatabase.FillNewTable(dt, NewRowCount, "tblInitialTimes")
         ' The new initial times are taken from the old annual totals table.
-        CreateNewDatabase.FillOldTable(odt, OldTablePpc, "tblAnnualTotals")
+        CreateNewDatabase.FillOldTable(odt, OldRowCount, "tblAnnualTotals")
         CreateNewDatabase.ConvertInitialTimes(odt, dt)
         StatusBar1.Text = "Converting Events Table"
         StatusBar1.Refresh()
         dt = New DataTable
         odt = New DataTable
-        CreateNewDatabase.FillNewTable(dt, NewTable, "tblEventAcc")
-        CreateNewDatabase.FillOldTable(odt, OldTablePpc, "tblEventAcc")
+        CreateNewDatabase.FillNewTable(dt, NewRowCount, "tblEventAcc")
+        CreateNewDatabase.FillOldTable(odt, OldRowCount, "tblEventAcc")
         CreateNewDatabase.ConvertEvents(odt, dt)
         StatusBar1.Text = "Converting Airports Table"
         StatusBar1.Refresh()
         dt = New DataTable
         odt = New DataTable
-        CreateNewDatabase.FillNewTable(dt, NewTable, "tblICAO")
-        CreateNewDatabase.FillOldTable(odt, OldTablePpc, "tblICAO")
+        CreateNewDatabase.FillNewTable(dt, NewRowCount, "tblICAO")
+        CreateNewDatabase.FillOldTable(odt, OldRowCount, "tblICAO")
         CreateNewDatabase.ConvertICAO(odt, dt)
         StatusBar1.Text = "Converting Load Info Table"
         StatusBar1.Refresh()
         dt = New DataTable
         odt = New DataTable
-        CreateNewDatabase.FillNewTable(dt, NewTable, "tblOPRData")
-        CreateNewDatabase.FillOldTable(odt, OldTablePpc, "tblOPRData")
+        CreateNewDatabase.FillNewTable(dt, NewRowCount, "tblOPRData")
+        CreateNewDatabase.FillOldTable(odt, OldRowCount, "tblOPRData")
         CreateNewDatabase.ConvertOPRData(odt, dt)
         StatusBar1.Text = "Converting Event Info Table"
         StatusBar1.Refresh()
         dt = New DataTable
         odt = New DataTable
-        CreateNewDatabase.FillNewTable(dt, NewTable, "tblEventInfo")
-        CreateNewDatabase.FillOldTable(odt, OldTablePpc, "tblEventInfo")
+        CreateNewDatabase.FillNewTable(dt, NewRowCount, "tblEventInfo")
+        CreateNewDatabase.FillOldTable(odt, OldRowCount, "tblEventInfo")
         CreateNewDatabase.ConvertEventInfo(odt, dt)
         StatusBar1.Text = "Converting UserPreference Table"
         StatusBar1.Refresh()
         dt = New DataTable
         odt = New DataTable
-        CreateNewDatabase.FillNewTable(dt, NewTable, "tblUserPref")
-        CreateNewDatabase.FillOldTable(odt, OldTablePpc, "tblUserPref")
+        CreateNewDatabase.FillNewTable(dt, NewRowCount, "tblUserPref")
+        CreateNewDatabase.FillOldTable(odt, OldRowCount, "tblUserPref")
         CreateNewDatabase.ConvertUserPref(odt, dt)
         StatusBar1.Text = "Converting TimeType Table"
         StatusBar1.Refresh()
         dt = New DataTable
         odt = New DataTable
-        CreateNewDatabase.FillNewTable(dt, NewTable, "tblFlightTimeType")
+        CreateNewDatabase.FillNewTable(dt, NewRowCount, "tblFlightTimeType")
         ' Custom time types are built from the old user preference table.
-        CreateNewDatabase.FillOldTable(odt, OldTablePpc, "tblUserPref")
+        CreateNewDatabase.FillOldTable(odt, OldRowCount, "tblUserPref")
         CreateNewDatabase.copyCustomTimeType(odt, dt)
         StatusBar1.Text = "Conversion complete.  Please copy the output file (PFL2.0.mdb) to the \Data folder of PFL 2."
         StatusBar1.Refresh()
