@@ -473,7 +473,7 @@ Module CreateNewDatabase
 
             strTableName = "Initial Times"
             ' Columns 3 to 22 are SubCat1 to SubCat20 and 23 is CheckArray, and
-            ' ConvertInitialTimes reads them by position.
+            ' ConvertInitialTimes reads them by their AnnTotDBinfo positions.
             mySQL = "SELECT AnnTotalID, intYear, dblYTDTotals, SubCat1, SubCat2, SubCat3, SubCat4, SubCat5, SubCat6, SubCat7, SubCat8, SubCat9, SubCat10, SubCat11, SubCat12, SubCat13, SubCat14, SubCat15, SubCat16, SubCat17, SubCat18, SubCat19, SubCat20, CheckArray " _
              & " FROM tblAnnualTotals "
             SQLCmd = New OleDbCommand(mySQL, Connector)
